@@ -1,0 +1,51 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents radReplace_Text__Multiple_Pairs As RadioButton
+    Friend WithEvents radReplace_Text__1Pair As RadioButton
+    Friend WithEvents GroupBox33 As GroupBox
+    Friend WithEvents txtReplace_Text__Note As TextBox
+    Friend WithEvents Label41 As Label
+    Friend WithEvents TabPage21 As TabPage
+    Friend WithEvents GroupBox30 As GroupBox
+    Friend WithEvents Label43 As Label
+    Friend WithEvents Label44 As Label
+    Friend WithEvents GroupBox34 As GroupBox
+    Friend WithEvents btnGenerate_Assembly__Select_Source_ExcelFile As Button
+    Friend WithEvents Label42 As Label
+    Friend WithEvents txtGenerate_Assembly__Select_Source_ExcelFile As TextBox
+    Friend WithEvents Label47 As Label
+    Friend WithEvents txtGenerate_Assembly__SheetNumber As TextBox
+    Friend WithEvents txtGenerate_Assembly__StartAtRow As TextBox
+    Friend WithEvents TabPage22 As TabPage
+    Friend WithEvents lblBarCodes_Error As Label
+    Friend WithEvents picBarCodes As PictureBox
+    Friend WithEvents Label51 As Label
+    Friend WithEvents txtBarCodes_Text_to_encode As TextBox
+    Friend WithEvents BarCodes_CopyToClipboard As Button
+    Friend WithEvents Label50 As Label
+    Friend WithEvents cboBarCodes_Type As ComboBox
+    Friend WithEvents TabPage23 As TabPage
+    Friend WithEvents GroupBox35 As GroupBox
+    Friend WithEvents GroupBox36 As GroupBox
+    Friend WithEvents radLoad_List_from_Excel_Auto__Duplicates As RadioButton
+    Friend WithEvents RadioButton2 As RadioButton
+    Friend WithEvents Label58 As Label
+    Friend WithEvents Label59 As Label
+    Friend WithEvents Label60 As Label
+    Friend WithEvents txtLoad_List_from_Excel_Auto__ReadStartAtRow As TextBox
+    Friend WithEvents txtLoad_List_from_Excel_Auto__ReadLookUpColumn As TextBox
+    Friend WithEvents txtLoad_List_from_Excel_Auto__ReadSheetNumber As TextBox
+    Friend WithEvents btnLoad_List_from_Excel_Auto__Select_Folder As Button
+    Friend WithEvents txtLoad_List_from_Excel_Auto__Select_Folder As TextBox
+    Friend WithEvents GroupBox37 As GroupBox
+    Friend WithEvents btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel As Button
+    Friend WithEvents txtLoad_List_from_Excel_Auto__Move_Excel_After As TextBox
+    Friend WithEvents TabPage24 As TabPage
+    Friend WithEvents UserDGV_FileSelection_Dependents As UserDGV
+    Friend WithEvents btnFileSelection_List_Dependents As Button
+    Friend WithEvents GroupBox38 As GroupBox
+    Friend WithEvents Label45 As Label
+    Friend WithEvents HelpAndVersion1 As HelpAndVersion
+    Friend WithEvents Timer1 As Timer
+End Class
