@@ -86,4 +86,37 @@ Partial Public Class Form1
     ''' </summary>
     Private components As System.ComponentModel.IContainer
 
+    Friend Sub ResetInterface()
+    End Sub
+
+    Friend Sub DisableInterface()
+    End Sub
+
+    Friend Sub EnableInterface()
+    End Sub
+
+    Private Sub tabAction_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles tabAction.SelectedIndexChanged
+    End Sub
+
+    Private Sub chkScaleToFit_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkScaleToFit.CheckedChanged
+    End Sub
+
+    Private Sub btnSelectConvertedFileLocation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelectConvertedFileLocation.Click
+    End Sub
+
+    Private Sub btnSelectZipFileLocation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelectZipFileLocation.Click
+    End Sub
+
+    Private Sub btnExportFlatPatternUseFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnExportFlatPatternUseFolder.Click
+    End Sub
+
+    Private Sub btnSaveConfig_UseFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSaveConfig_UseFolder.Click
+    End Sub
+
+    Private Sub btnSaveConfigAsDrawings_UseFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSaveConfigAsDrawings_UseFolder.Click
+    End Sub
+
+    Private Sub btnView_UseFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnView_UseFolder.Click
+    End Sub
+
 End Class

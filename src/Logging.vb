@@ -66,7 +66,17 @@ Public Class Logging
     End Sub
 
     Public Shared Sub LogInfo(ByVal ex As Exception, ByVal sCustomMessage As String)
-
+        If GetEnableSendEmailOnError() Then
+            EMail.SendEmail("support@company.example", _
+                            "support@company.example", _
+                            New String() {"support@company.example"}, _
+                            Nothing, _
+                            "Exception !", _
+                            FormatErrorMessageForEmail(ex, sCustomMessage, LogType.Exception, -1))
+        End If
+        If GetEnableLoggingToFile() Then
+            LogToFile(ex, sCustomMessage, LogType.Exception, 0)
+        End If
     End Sub
 
     ''' <summary>

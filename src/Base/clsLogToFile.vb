@@ -22,6 +22,8 @@ Namespace Base
         ''' trace.
         ''' </summary>
         Public Function WriteToErrorLog(Optional ByVal iTitle As Title = Title.Exception, Optional ByVal sMsg As String = "", Optional ByVal stkTrace As String = "") As Boolean
+            Logging.LogToFile(Nothing, sMsg & If(stkTrace = "", "", vbCrLf & stkTrace), CType(iTitle, Logging.LogType), 0)
+            Return True
         End Function
     End Module
 End Namespace
