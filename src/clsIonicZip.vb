@@ -1,8 +1,14 @@
 Imports System.CodeDom
 Imports System.IO
+Imports Ionic.Zip
 
 Public Class clsIonicZip
     Public Event DoneWithFile(ByVal iFileCount As Integer, ByVal strFileName As String)
+
+    ''' <summary>
+    ''' The archive being filled by the Add methods; SaveZip writes it and starts a new one.
+    ''' </summary>
+    Private m_oZip As ZipFile
 
     ''' <summary>
     ''' Empty string means success; any other value is the first error message.
@@ -34,6 +40,8 @@ Public Class clsIonicZip
     Public Function AddFileSpecificPath(ByVal sFullPathFileToZip As String, ByVal sDirectoryPathInArchiveIfAny As String) As String
         If File.Exists(sFullPathFileToZip) Then
             Try
+                If m_oZip Is Nothing Then m_oZip = New ZipFile
+                m_oZip.AddFile(sFullPathFileToZip, sDirectoryPathInArchiveIfAny)
                 Return ""
             Catch ex As Exception
                 Return ex.Message
@@ -49,6 +57,8 @@ Public Class clsIonicZip
     Public Function AddFileNoPath(ByVal sFullPathFileToZip As String) As String
         If File.Exists(sFullPathFileToZip) Then
             Try
+                If m_oZip Is Nothing Then m_oZip = New ZipFile
+                m_oZip.AddFile(sFullPathFileToZip, "")
                 Return ""
             Catch ex As Exception
                 Return ex.Message
@@ -61,6 +71,8 @@ Public Class clsIonicZip
     Public Function AddFileOriginalPath(ByVal sFullPathFileToZip As String) As String
         If File.Exists(sFullPathFileToZip) Then
             Try
+                If m_oZip Is Nothing Then m_oZip = New ZipFile
+                m_oZip.AddFile(sFullPathFileToZip)
                 Return ""
             Catch ex As Exception
                 Return ex.Message
@@ -71,9 +83,14 @@ Public Class clsIonicZip
     End Function
     Public Function SaveZip(ByVal sDestinationZipFile As String) As String
         Try
+            If m_oZip Is Nothing Then m_oZip = New ZipFile
+            m_oZip.Save(sDestinationZipFile)
             Return ""
         Catch ex As Exception
             Return ex.Message
+        Finally
+            If m_oZip IsNot Nothing Then m_oZip.Dispose()
+            m_oZip = Nothing
         End Try
     End Function
 End Class
