@@ -17,6 +17,9 @@ Partial Class Form1
 
 	''' <summary>
 	''' Creates the controls that the code reads or handles, in a plain fixed layout.
+	''' Both multiline tab controls have fixed 150-pixel tabs and are 599 and 449 pixels wide, so
+	''' that Mono, which leaves the first tab that does not fit at the end of its row, still
+	''' shows every caption.
 	''' </summary>
 	<System.Diagnostics.DebuggerStepThrough()>
 	Private Sub InitializeComponent()
@@ -345,7 +348,7 @@ Partial Class Form1
 		Me.tabFilesSelection_BatchResults.Location = New System.Drawing.Point(8, 8)
 		Me.tabFilesSelection_BatchResults.Name = "tabFilesSelection_BatchResults"
 		Me.tabFilesSelection_BatchResults.SelectedIndex = 0
-		Me.tabFilesSelection_BatchResults.Size = New System.Drawing.Size(476, 630)
+		Me.tabFilesSelection_BatchResults.Size = New System.Drawing.Size(456, 630)
 		Me.tabFilesSelection_BatchResults.TabIndex = 0
 		'
 		'TabPage9
@@ -365,7 +368,7 @@ Partial Class Form1
 		Me.tabFileSelection.Controls.Add(Me.TabPage5)
 		Me.tabFileSelection.Controls.Add(Me.TabPage24)
 		Me.tabFileSelection.Dock = System.Windows.Forms.DockStyle.Fill
-		Me.tabFileSelection.ItemSize = New System.Drawing.Size(148, 20)
+		Me.tabFileSelection.ItemSize = New System.Drawing.Size(150, 20)
 		Me.tabFileSelection.Multiline = True
 		Me.tabFileSelection.Name = "tabFileSelection"
 		Me.tabFileSelection.SelectedIndex = 0
@@ -404,7 +407,7 @@ Partial Class Form1
 		Me.UserDGV_DragDrop.AllowDrop = True
 		Me.UserDGV_DragDrop.Location = New System.Drawing.Point(6, 36)
 		Me.UserDGV_DragDrop.Name = "UserDGV_DragDrop"
-		Me.UserDGV_DragDrop.Size = New System.Drawing.Size(448, 470)
+		Me.UserDGV_DragDrop.Size = New System.Drawing.Size(428, 470)
 		Me.UserDGV_DragDrop.TabIndex = 2
 		'
 		'TabPage2
@@ -428,7 +431,7 @@ Partial Class Form1
 		Me.GroupBox9.Controls.Add(Me.txtReadStartAtRow)
 		Me.GroupBox9.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox9.Name = "GroupBox9"
-		Me.GroupBox9.Size = New System.Drawing.Size(448, 130)
+		Me.GroupBox9.Size = New System.Drawing.Size(428, 130)
 		Me.GroupBox9.TabIndex = 0
 		Me.GroupBox9.Text = "Excel File"
 		'
@@ -436,12 +439,12 @@ Partial Class Form1
 		'
 		Me.txtReadDataFromFile.Location = New System.Drawing.Point(10, 20)
 		Me.txtReadDataFromFile.Name = "txtReadDataFromFile"
-		Me.txtReadDataFromFile.Size = New System.Drawing.Size(338, 20)
+		Me.txtReadDataFromFile.Size = New System.Drawing.Size(318, 20)
 		Me.txtReadDataFromFile.TabIndex = 0
 		'
 		'btnSelectExcelFile
 		'
-		Me.btnSelectExcelFile.Location = New System.Drawing.Point(354, 18)
+		Me.btnSelectExcelFile.Location = New System.Drawing.Point(334, 18)
 		Me.btnSelectExcelFile.Name = "btnSelectExcelFile"
 		Me.btnSelectExcelFile.Size = New System.Drawing.Size(84, 24)
 		Me.btnSelectExcelFile.TabIndex = 1
@@ -504,7 +507,7 @@ Partial Class Form1
 		Me.GroupBox10.Controls.Add(Me.btnSelectFolderListTab)
 		Me.GroupBox10.Location = New System.Drawing.Point(6, 142)
 		Me.GroupBox10.Name = "GroupBox10"
-		Me.GroupBox10.Size = New System.Drawing.Size(448, 96)
+		Me.GroupBox10.Size = New System.Drawing.Size(428, 96)
 		Me.GroupBox10.TabIndex = 1
 		Me.GroupBox10.Text = "File Location"
 		'
@@ -531,12 +534,12 @@ Partial Class Form1
 		'
 		Me.txtUseFolderListTab.Location = New System.Drawing.Point(10, 66)
 		Me.txtUseFolderListTab.Name = "txtUseFolderListTab"
-		Me.txtUseFolderListTab.Size = New System.Drawing.Size(338, 20)
+		Me.txtUseFolderListTab.Size = New System.Drawing.Size(318, 20)
 		Me.txtUseFolderListTab.TabIndex = 2
 		'
 		'btnSelectFolderListTab
 		'
-		Me.btnSelectFolderListTab.Location = New System.Drawing.Point(354, 64)
+		Me.btnSelectFolderListTab.Location = New System.Drawing.Point(334, 64)
 		Me.btnSelectFolderListTab.Name = "btnSelectFolderListTab"
 		Me.btnSelectFolderListTab.Size = New System.Drawing.Size(84, 24)
 		Me.btnSelectFolderListTab.TabIndex = 3
@@ -549,7 +552,7 @@ Partial Class Form1
 		Me.GroupBox11.Controls.Add(Me.optDuplicatesNo)
 		Me.GroupBox11.Location = New System.Drawing.Point(6, 244)
 		Me.GroupBox11.Name = "GroupBox11"
-		Me.GroupBox11.Size = New System.Drawing.Size(448, 48)
+		Me.GroupBox11.Size = New System.Drawing.Size(428, 48)
 		Me.GroupBox11.TabIndex = 2
 		Me.GroupBox11.Text = "Duplicates"
 		'
@@ -592,7 +595,7 @@ Partial Class Form1
 		Me.GroupBox35.Controls.Add(Me.txtLoad_List_from_Excel_Auto__ReadStartAtRow)
 		Me.GroupBox35.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox35.Name = "GroupBox35"
-		Me.GroupBox35.Size = New System.Drawing.Size(448, 130)
+		Me.GroupBox35.Size = New System.Drawing.Size(428, 130)
 		Me.GroupBox35.TabIndex = 0
 		Me.GroupBox35.Text = "Read Excel Files from Folder"
 		'
@@ -600,12 +603,12 @@ Partial Class Form1
 		'
 		Me.txtLoad_List_from_Excel_Auto__Select_Folder.Location = New System.Drawing.Point(10, 20)
 		Me.txtLoad_List_from_Excel_Auto__Select_Folder.Name = "txtLoad_List_from_Excel_Auto__Select_Folder"
-		Me.txtLoad_List_from_Excel_Auto__Select_Folder.Size = New System.Drawing.Size(338, 20)
+		Me.txtLoad_List_from_Excel_Auto__Select_Folder.Size = New System.Drawing.Size(318, 20)
 		Me.txtLoad_List_from_Excel_Auto__Select_Folder.TabIndex = 0
 		'
 		'btnLoad_List_from_Excel_Auto__Select_Folder
 		'
-		Me.btnLoad_List_from_Excel_Auto__Select_Folder.Location = New System.Drawing.Point(354, 18)
+		Me.btnLoad_List_from_Excel_Auto__Select_Folder.Location = New System.Drawing.Point(334, 18)
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder.Name = "btnLoad_List_from_Excel_Auto__Select_Folder"
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder.Size = New System.Drawing.Size(84, 24)
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder.TabIndex = 1
@@ -666,7 +669,7 @@ Partial Class Form1
 		Me.GroupBox37.Controls.Add(Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel)
 		Me.GroupBox37.Location = New System.Drawing.Point(6, 142)
 		Me.GroupBox37.Name = "GroupBox37"
-		Me.GroupBox37.Size = New System.Drawing.Size(448, 52)
+		Me.GroupBox37.Size = New System.Drawing.Size(428, 52)
 		Me.GroupBox37.TabIndex = 1
 		Me.GroupBox37.Text = "Move Excel Files after Reading to"
 		'
@@ -674,12 +677,12 @@ Partial Class Form1
 		'
 		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After.Location = New System.Drawing.Point(10, 20)
 		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After.Name = "txtLoad_List_from_Excel_Auto__Move_Excel_After"
-		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After.Size = New System.Drawing.Size(338, 20)
+		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After.Size = New System.Drawing.Size(318, 20)
 		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After.TabIndex = 0
 		'
 		'btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel
 		'
-		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel.Location = New System.Drawing.Point(354, 18)
+		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel.Location = New System.Drawing.Point(334, 18)
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel.Name = "btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel"
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel.Size = New System.Drawing.Size(84, 24)
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel.TabIndex = 1
@@ -709,12 +712,12 @@ Partial Class Form1
 		'
 		Me.txtSelectFolderSearchFoldersTab.Location = New System.Drawing.Point(6, 36)
 		Me.txtSelectFolderSearchFoldersTab.Name = "txtSelectFolderSearchFoldersTab"
-		Me.txtSelectFolderSearchFoldersTab.Size = New System.Drawing.Size(342, 20)
+		Me.txtSelectFolderSearchFoldersTab.Size = New System.Drawing.Size(322, 20)
 		Me.txtSelectFolderSearchFoldersTab.TabIndex = 1
 		'
 		'btnSelectFolderSearchFoldersTab
 		'
-		Me.btnSelectFolderSearchFoldersTab.Location = New System.Drawing.Point(354, 34)
+		Me.btnSelectFolderSearchFoldersTab.Location = New System.Drawing.Point(334, 34)
 		Me.btnSelectFolderSearchFoldersTab.Name = "btnSelectFolderSearchFoldersTab"
 		Me.btnSelectFolderSearchFoldersTab.Size = New System.Drawing.Size(100, 24)
 		Me.btnSelectFolderSearchFoldersTab.TabIndex = 2
@@ -725,7 +728,7 @@ Partial Class Form1
 		'
 		Me.UserDGV1_SearchFolders.Location = New System.Drawing.Point(6, 64)
 		Me.UserDGV1_SearchFolders.Name = "UserDGV1_SearchFolders"
-		Me.UserDGV1_SearchFolders.Size = New System.Drawing.Size(448, 442)
+		Me.UserDGV1_SearchFolders.Size = New System.Drawing.Size(428, 442)
 		Me.UserDGV1_SearchFolders.TabIndex = 3
 		'
 		'TabPage3
@@ -771,7 +774,7 @@ Partial Class Form1
 		'
 		Me.UserDGV_FileSelection_Dependents.Location = New System.Drawing.Point(6, 36)
 		Me.UserDGV_FileSelection_Dependents.Name = "UserDGV_FileSelection_Dependents"
-		Me.UserDGV_FileSelection_Dependents.Size = New System.Drawing.Size(448, 470)
+		Me.UserDGV_FileSelection_Dependents.Size = New System.Drawing.Size(428, 470)
 		Me.UserDGV_FileSelection_Dependents.TabIndex = 1
 		'
 		'TabPage10
@@ -829,7 +832,7 @@ Partial Class Form1
 		'
 		Me.txtBarCodes_Text_to_encode.Location = New System.Drawing.Point(110, 38)
 		Me.txtBarCodes_Text_to_encode.Name = "txtBarCodes_Text_to_encode"
-		Me.txtBarCodes_Text_to_encode.Size = New System.Drawing.Size(340, 20)
+		Me.txtBarCodes_Text_to_encode.Size = New System.Drawing.Size(328, 20)
 		Me.txtBarCodes_Text_to_encode.TabIndex = 3
 		'
 		'BarCodes_CopyToClipboard
@@ -846,7 +849,7 @@ Partial Class Form1
 		Me.lblBarCodes_Error.ForeColor = System.Drawing.Color.Red
 		Me.lblBarCodes_Error.Location = New System.Drawing.Point(8, 98)
 		Me.lblBarCodes_Error.Name = "lblBarCodes_Error"
-		Me.lblBarCodes_Error.Size = New System.Drawing.Size(450, 20)
+		Me.lblBarCodes_Error.Size = New System.Drawing.Size(430, 20)
 		Me.lblBarCodes_Error.TabIndex = 5
 		'
 		'picBarCodes
@@ -855,7 +858,7 @@ Partial Class Form1
 		Me.picBarCodes.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
 		Me.picBarCodes.Location = New System.Drawing.Point(8, 122)
 		Me.picBarCodes.Name = "picBarCodes"
-		Me.picBarCodes.Size = New System.Drawing.Size(450, 250)
+		Me.picBarCodes.Size = New System.Drawing.Size(430, 250)
 		Me.picBarCodes.TabStop = False
 		'
 		'tabAction
@@ -875,12 +878,12 @@ Partial Class Form1
 		Me.tabAction.Controls.Add(Me.TabPage18)
 		Me.tabAction.Controls.Add(Me.TabPage19)
 		Me.tabAction.Controls.Add(Me.TabPage21)
-		Me.tabAction.Location = New System.Drawing.Point(492, 8)
-		Me.tabAction.ItemSize = New System.Drawing.Size(158, 20)
+		Me.tabAction.Location = New System.Drawing.Point(472, 8)
+		Me.tabAction.ItemSize = New System.Drawing.Size(150, 20)
 		Me.tabAction.Multiline = True
 		Me.tabAction.Name = "tabAction"
 		Me.tabAction.SelectedIndex = 0
-		Me.tabAction.Size = New System.Drawing.Size(492, 520)
+		Me.tabAction.Size = New System.Drawing.Size(599, 520)
 		Me.tabAction.SizeMode = System.Windows.Forms.TabSizeMode.Fixed
 		Me.tabAction.TabIndex = 1
 		'
@@ -902,7 +905,7 @@ Partial Class Form1
 		Me.GroupBox2.Controls.Add(Me.lstPlotDevices)
 		Me.GroupBox2.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox2.Name = "GroupBox2"
-		Me.GroupBox2.Size = New System.Drawing.Size(230, 170)
+		Me.GroupBox2.Size = New System.Drawing.Size(285, 170)
 		Me.GroupBox2.TabIndex = 0
 		Me.GroupBox2.Text = "Printer"
 		'
@@ -911,7 +914,7 @@ Partial Class Form1
 		Me.lstPlotDevices.FormattingEnabled = True
 		Me.lstPlotDevices.Location = New System.Drawing.Point(8, 18)
 		Me.lstPlotDevices.Name = "lstPlotDevices"
-		Me.lstPlotDevices.Size = New System.Drawing.Size(214, 144)
+		Me.lstPlotDevices.Size = New System.Drawing.Size(269, 144)
 		Me.lstPlotDevices.TabIndex = 0
 		'
 		'GroupBox3
@@ -919,7 +922,7 @@ Partial Class Form1
 		Me.GroupBox3.Controls.Add(Me.lstMediaSizes)
 		Me.GroupBox3.Location = New System.Drawing.Point(6, 182)
 		Me.GroupBox3.Name = "GroupBox3"
-		Me.GroupBox3.Size = New System.Drawing.Size(230, 170)
+		Me.GroupBox3.Size = New System.Drawing.Size(285, 170)
 		Me.GroupBox3.TabIndex = 1
 		Me.GroupBox3.Text = "Paper Size"
 		'
@@ -928,14 +931,14 @@ Partial Class Form1
 		Me.lstMediaSizes.FormattingEnabled = True
 		Me.lstMediaSizes.Location = New System.Drawing.Point(8, 18)
 		Me.lstMediaSizes.Name = "lstMediaSizes"
-		Me.lstMediaSizes.Size = New System.Drawing.Size(214, 144)
+		Me.lstMediaSizes.Size = New System.Drawing.Size(269, 144)
 		Me.lstMediaSizes.TabIndex = 0
 		'
 		'chkUseSizeSavedInDoc
 		'
 		Me.chkUseSizeSavedInDoc.Location = New System.Drawing.Point(10, 358)
 		Me.chkUseSizeSavedInDoc.Name = "chkUseSizeSavedInDoc"
-		Me.chkUseSizeSavedInDoc.Size = New System.Drawing.Size(460, 20)
+		Me.chkUseSizeSavedInDoc.Size = New System.Drawing.Size(570, 20)
 		Me.chkUseSizeSavedInDoc.TabIndex = 2
 		Me.chkUseSizeSavedInDoc.Text = "Use the paper size saved in the document"
 		Me.chkUseSizeSavedInDoc.UseVisualStyleBackColor = True
@@ -945,9 +948,9 @@ Partial Class Form1
 		Me.grpDrawing_Orientation.Controls.Add(Me.radAutoSelectOrientation)
 		Me.grpDrawing_Orientation.Controls.Add(Me.rad0Degrees)
 		Me.grpDrawing_Orientation.Controls.Add(Me.rad90Degrees)
-		Me.grpDrawing_Orientation.Location = New System.Drawing.Point(246, 6)
+		Me.grpDrawing_Orientation.Location = New System.Drawing.Point(297, 6)
 		Me.grpDrawing_Orientation.Name = "grpDrawing_Orientation"
-		Me.grpDrawing_Orientation.Size = New System.Drawing.Size(230, 92)
+		Me.grpDrawing_Orientation.Size = New System.Drawing.Size(285, 92)
 		Me.grpDrawing_Orientation.TabIndex = 3
 		Me.grpDrawing_Orientation.Text = "Orientation"
 		'
@@ -982,9 +985,9 @@ Partial Class Form1
 		'grpNumber_of_Copies
 		'
 		Me.grpNumber_of_Copies.Controls.Add(Me.txtNumberCopies)
-		Me.grpNumber_of_Copies.Location = New System.Drawing.Point(246, 104)
+		Me.grpNumber_of_Copies.Location = New System.Drawing.Point(297, 104)
 		Me.grpNumber_of_Copies.Name = "grpNumber_of_Copies"
-		Me.grpNumber_of_Copies.Size = New System.Drawing.Size(230, 48)
+		Me.grpNumber_of_Copies.Size = New System.Drawing.Size(285, 48)
 		Me.grpNumber_of_Copies.TabIndex = 4
 		Me.grpNumber_of_Copies.Text = "Number of Copies"
 		'
@@ -1001,9 +1004,9 @@ Partial Class Form1
 		Me.grpScale.Controls.Add(Me.chkScaleToFit)
 		Me.grpScale.Controls.Add(Me.Label1)
 		Me.grpScale.Controls.Add(Me.txtScale)
-		Me.grpScale.Location = New System.Drawing.Point(246, 158)
+		Me.grpScale.Location = New System.Drawing.Point(297, 158)
 		Me.grpScale.Name = "grpScale"
-		Me.grpScale.Size = New System.Drawing.Size(230, 72)
+		Me.grpScale.Size = New System.Drawing.Size(285, 72)
 		Me.grpScale.TabIndex = 5
 		Me.grpScale.Text = "Scale"
 		'
@@ -1035,9 +1038,9 @@ Partial Class Form1
 		'
 		'chkUse_Spooler
 		'
-		Me.chkUse_Spooler.Location = New System.Drawing.Point(250, 238)
+		Me.chkUse_Spooler.Location = New System.Drawing.Point(301, 238)
 		Me.chkUse_Spooler.Name = "chkUse_Spooler"
-		Me.chkUse_Spooler.Size = New System.Drawing.Size(220, 20)
+		Me.chkUse_Spooler.Size = New System.Drawing.Size(285, 20)
 		Me.chkUse_Spooler.TabIndex = 6
 		Me.chkUse_Spooler.Text = "Use the spooler"
 		Me.chkUse_Spooler.UseVisualStyleBackColor = True
@@ -1067,7 +1070,7 @@ Partial Class Form1
 		Me.GroupBox4.Controls.Add(Me.chkSaveToCATIA)
 		Me.GroupBox4.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox4.Name = "GroupBox4"
-		Me.GroupBox4.Size = New System.Drawing.Size(470, 196)
+		Me.GroupBox4.Size = New System.Drawing.Size(580, 196)
 		Me.GroupBox4.TabIndex = 0
 		Me.GroupBox4.Text = "Convert To"
 		'
@@ -1136,7 +1139,7 @@ Partial Class Form1
 		'
 		'chkSaveToIGES
 		'
-		Me.chkSaveToIGES.Location = New System.Drawing.Point(240, 18)
+		Me.chkSaveToIGES.Location = New System.Drawing.Point(300, 18)
 		Me.chkSaveToIGES.Name = "chkSaveToIGES"
 		Me.chkSaveToIGES.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToIGES.TabIndex = 7
@@ -1145,7 +1148,7 @@ Partial Class Form1
 		'
 		'chkSaveToJPG
 		'
-		Me.chkSaveToJPG.Location = New System.Drawing.Point(240, 42)
+		Me.chkSaveToJPG.Location = New System.Drawing.Point(300, 42)
 		Me.chkSaveToJPG.Name = "chkSaveToJPG"
 		Me.chkSaveToJPG.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToJPG.TabIndex = 8
@@ -1154,7 +1157,7 @@ Partial Class Form1
 		'
 		'chkSaveToSTEP
 		'
-		Me.chkSaveToSTEP.Location = New System.Drawing.Point(240, 66)
+		Me.chkSaveToSTEP.Location = New System.Drawing.Point(300, 66)
 		Me.chkSaveToSTEP.Name = "chkSaveToSTEP"
 		Me.chkSaveToSTEP.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToSTEP.TabIndex = 9
@@ -1163,7 +1166,7 @@ Partial Class Form1
 		'
 		'chkSaveToSTL
 		'
-		Me.chkSaveToSTL.Location = New System.Drawing.Point(240, 90)
+		Me.chkSaveToSTL.Location = New System.Drawing.Point(300, 90)
 		Me.chkSaveToSTL.Name = "chkSaveToSTL"
 		Me.chkSaveToSTL.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToSTL.TabIndex = 10
@@ -1172,7 +1175,7 @@ Partial Class Form1
 		'
 		'chkSaveToTIF
 		'
-		Me.chkSaveToTIF.Location = New System.Drawing.Point(240, 114)
+		Me.chkSaveToTIF.Location = New System.Drawing.Point(300, 114)
 		Me.chkSaveToTIF.Name = "chkSaveToTIF"
 		Me.chkSaveToTIF.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToTIF.TabIndex = 11
@@ -1181,7 +1184,7 @@ Partial Class Form1
 		'
 		'chkSaveToCATIA
 		'
-		Me.chkSaveToCATIA.Location = New System.Drawing.Point(240, 138)
+		Me.chkSaveToCATIA.Location = New System.Drawing.Point(300, 138)
 		Me.chkSaveToCATIA.Name = "chkSaveToCATIA"
 		Me.chkSaveToCATIA.Size = New System.Drawing.Size(210, 20)
 		Me.chkSaveToCATIA.TabIndex = 12
@@ -1196,7 +1199,7 @@ Partial Class Form1
 		Me.GroupBox12.Controls.Add(Me.btnSelectConvertedFileLocation)
 		Me.GroupBox12.Location = New System.Drawing.Point(6, 208)
 		Me.GroupBox12.Name = "GroupBox12"
-		Me.GroupBox12.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox12.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox12.TabIndex = 1
 		Me.GroupBox12.Text = "Converted File Location"
 		'
@@ -1223,12 +1226,12 @@ Partial Class Form1
 		'
 		Me.txtConvertedFileLocation.Location = New System.Drawing.Point(10, 66)
 		Me.txtConvertedFileLocation.Name = "txtConvertedFileLocation"
-		Me.txtConvertedFileLocation.Size = New System.Drawing.Size(360, 20)
+		Me.txtConvertedFileLocation.Size = New System.Drawing.Size(470, 20)
 		Me.txtConvertedFileLocation.TabIndex = 2
 		'
 		'btnSelectConvertedFileLocation
 		'
-		Me.btnSelectConvertedFileLocation.Location = New System.Drawing.Point(376, 64)
+		Me.btnSelectConvertedFileLocation.Location = New System.Drawing.Point(486, 64)
 		Me.btnSelectConvertedFileLocation.Name = "btnSelectConvertedFileLocation"
 		Me.btnSelectConvertedFileLocation.Size = New System.Drawing.Size(84, 24)
 		Me.btnSelectConvertedFileLocation.TabIndex = 3
@@ -1250,7 +1253,7 @@ Partial Class Form1
 		Me.GroupBox5.Controls.Add(Me.radZipFilesIndividually)
 		Me.GroupBox5.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox5.Name = "GroupBox5"
-		Me.GroupBox5.Size = New System.Drawing.Size(470, 72)
+		Me.GroupBox5.Size = New System.Drawing.Size(580, 72)
 		Me.GroupBox5.TabIndex = 0
 		Me.GroupBox5.Text = "Zip Files"
 		'
@@ -1268,7 +1271,7 @@ Partial Class Form1
 		'
 		Me.txtZipFileName.Location = New System.Drawing.Point(176, 17)
 		Me.txtZipFileName.Name = "txtZipFileName"
-		Me.txtZipFileName.Size = New System.Drawing.Size(284, 20)
+		Me.txtZipFileName.Size = New System.Drawing.Size(394, 20)
 		Me.txtZipFileName.TabIndex = 1
 		'
 		'radZipFilesIndividually
@@ -1286,7 +1289,7 @@ Partial Class Form1
 		Me.GroupBox1.Controls.Add(Me.btnSelectZipFileLocation)
 		Me.GroupBox1.Location = New System.Drawing.Point(6, 84)
 		Me.GroupBox1.Name = "GroupBox1"
-		Me.GroupBox1.Size = New System.Drawing.Size(470, 52)
+		Me.GroupBox1.Size = New System.Drawing.Size(580, 52)
 		Me.GroupBox1.TabIndex = 1
 		Me.GroupBox1.Text = "Zip File Location"
 		'
@@ -1294,12 +1297,12 @@ Partial Class Form1
 		'
 		Me.txtZipFileLocation.Location = New System.Drawing.Point(10, 20)
 		Me.txtZipFileLocation.Name = "txtZipFileLocation"
-		Me.txtZipFileLocation.Size = New System.Drawing.Size(360, 20)
+		Me.txtZipFileLocation.Size = New System.Drawing.Size(470, 20)
 		Me.txtZipFileLocation.TabIndex = 0
 		'
 		'btnSelectZipFileLocation
 		'
-		Me.btnSelectZipFileLocation.Location = New System.Drawing.Point(376, 18)
+		Me.btnSelectZipFileLocation.Location = New System.Drawing.Point(486, 18)
 		Me.btnSelectZipFileLocation.Name = "btnSelectZipFileLocation"
 		Me.btnSelectZipFileLocation.Size = New System.Drawing.Size(84, 24)
 		Me.btnSelectZipFileLocation.TabIndex = 1
@@ -1323,7 +1326,7 @@ Partial Class Form1
 		Me.GroupBox33.Controls.Add(Me.radReplace_Text__Multiple_Pairs)
 		Me.GroupBox33.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox33.Name = "GroupBox33"
-		Me.GroupBox33.Size = New System.Drawing.Size(470, 48)
+		Me.GroupBox33.Size = New System.Drawing.Size(580, 48)
 		Me.GroupBox33.TabIndex = 0
 		Me.GroupBox33.Text = "Text Pairs"
 		'
@@ -1354,7 +1357,7 @@ Partial Class Form1
 		Me.grpReplace_Text__1Pair.Controls.Add(Me.txtReplaceText)
 		Me.grpReplace_Text__1Pair.Location = New System.Drawing.Point(6, 60)
 		Me.grpReplace_Text__1Pair.Name = "grpReplace_Text__1Pair"
-		Me.grpReplace_Text__1Pair.Size = New System.Drawing.Size(470, 76)
+		Me.grpReplace_Text__1Pair.Size = New System.Drawing.Size(580, 76)
 		Me.grpReplace_Text__1Pair.TabIndex = 1
 		Me.grpReplace_Text__1Pair.Text = "One Pair"
 		'
@@ -1370,7 +1373,7 @@ Partial Class Form1
 		'
 		Me.txtFindText.Location = New System.Drawing.Point(100, 19)
 		Me.txtFindText.Name = "txtFindText"
-		Me.txtFindText.Size = New System.Drawing.Size(360, 20)
+		Me.txtFindText.Size = New System.Drawing.Size(470, 20)
 		Me.txtFindText.TabIndex = 1
 		'
 		'Label40
@@ -1385,7 +1388,7 @@ Partial Class Form1
 		'
 		Me.txtReplaceText.Location = New System.Drawing.Point(100, 45)
 		Me.txtReplaceText.Name = "txtReplaceText"
-		Me.txtReplaceText.Size = New System.Drawing.Size(360, 20)
+		Me.txtReplaceText.Size = New System.Drawing.Size(470, 20)
 		Me.txtReplaceText.TabIndex = 3
 		'
 		'grpReplace_Text__Multiple_Pairs
@@ -1402,7 +1405,7 @@ Partial Class Form1
 		Me.grpReplace_Text__Multiple_Pairs.Controls.Add(Me.txtReplace_Text__StartAtRow)
 		Me.grpReplace_Text__Multiple_Pairs.Location = New System.Drawing.Point(6, 142)
 		Me.grpReplace_Text__Multiple_Pairs.Name = "grpReplace_Text__Multiple_Pairs"
-		Me.grpReplace_Text__Multiple_Pairs.Size = New System.Drawing.Size(470, 156)
+		Me.grpReplace_Text__Multiple_Pairs.Size = New System.Drawing.Size(580, 156)
 		Me.grpReplace_Text__Multiple_Pairs.TabIndex = 2
 		Me.grpReplace_Text__Multiple_Pairs.Text = "Pairs from Excel"
 		'
@@ -1410,12 +1413,12 @@ Partial Class Form1
 		'
 		Me.txtReplace_Text__Select_Source_ExcelFile.Location = New System.Drawing.Point(10, 20)
 		Me.txtReplace_Text__Select_Source_ExcelFile.Name = "txtReplace_Text__Select_Source_ExcelFile"
-		Me.txtReplace_Text__Select_Source_ExcelFile.Size = New System.Drawing.Size(360, 20)
+		Me.txtReplace_Text__Select_Source_ExcelFile.Size = New System.Drawing.Size(470, 20)
 		Me.txtReplace_Text__Select_Source_ExcelFile.TabIndex = 0
 		'
 		'btnReplace_Text__Select_Source_ExcelFile
 		'
-		Me.btnReplace_Text__Select_Source_ExcelFile.Location = New System.Drawing.Point(376, 18)
+		Me.btnReplace_Text__Select_Source_ExcelFile.Location = New System.Drawing.Point(486, 18)
 		Me.btnReplace_Text__Select_Source_ExcelFile.Name = "btnReplace_Text__Select_Source_ExcelFile"
 		Me.btnReplace_Text__Select_Source_ExcelFile.Size = New System.Drawing.Size(84, 24)
 		Me.btnReplace_Text__Select_Source_ExcelFile.TabIndex = 1
@@ -1492,7 +1495,7 @@ Partial Class Form1
 		Me.GroupBox32.Controls.Add(Me.radReplace_Text__Replace)
 		Me.GroupBox32.Location = New System.Drawing.Point(6, 304)
 		Me.GroupBox32.Name = "GroupBox32"
-		Me.GroupBox32.Size = New System.Drawing.Size(230, 48)
+		Me.GroupBox32.Size = New System.Drawing.Size(285, 48)
 		Me.GroupBox32.TabIndex = 3
 		Me.GroupBox32.Text = "Mode"
 		'
@@ -1518,9 +1521,9 @@ Partial Class Form1
 		'GroupBox31
 		'
 		Me.GroupBox31.Controls.Add(Me.chkReplace_Text__CaseSensitive)
-		Me.GroupBox31.Location = New System.Drawing.Point(246, 304)
+		Me.GroupBox31.Location = New System.Drawing.Point(297, 304)
 		Me.GroupBox31.Name = "GroupBox31"
-		Me.GroupBox31.Size = New System.Drawing.Size(230, 48)
+		Me.GroupBox31.Size = New System.Drawing.Size(285, 48)
 		Me.GroupBox31.TabIndex = 4
 		Me.GroupBox31.Text = "Options"
 		'
@@ -1548,7 +1551,7 @@ Partial Class Form1
 		Me.GroupBox15.Controls.Add(Me.chkExportFlatPatternDXF)
 		Me.GroupBox15.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox15.Name = "GroupBox15"
-		Me.GroupBox15.Size = New System.Drawing.Size(470, 48)
+		Me.GroupBox15.Size = New System.Drawing.Size(580, 48)
 		Me.GroupBox15.TabIndex = 0
 		Me.GroupBox15.Text = "File Type"
 		'
@@ -1578,7 +1581,7 @@ Partial Class Form1
 		Me.GroupBox14.Controls.Add(Me.btnExportFlatPatternUseFolder)
 		Me.GroupBox14.Location = New System.Drawing.Point(6, 60)
 		Me.GroupBox14.Name = "GroupBox14"
-		Me.GroupBox14.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox14.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox14.TabIndex = 1
 		Me.GroupBox14.Text = "Exported File Location"
 		'
@@ -1605,12 +1608,12 @@ Partial Class Form1
 		'
 		Me.txtExportFlatPatternUseFolder.Location = New System.Drawing.Point(10, 66)
 		Me.txtExportFlatPatternUseFolder.Name = "txtExportFlatPatternUseFolder"
-		Me.txtExportFlatPatternUseFolder.Size = New System.Drawing.Size(360, 20)
+		Me.txtExportFlatPatternUseFolder.Size = New System.Drawing.Size(470, 20)
 		Me.txtExportFlatPatternUseFolder.TabIndex = 2
 		'
 		'btnExportFlatPatternUseFolder
 		'
-		Me.btnExportFlatPatternUseFolder.Location = New System.Drawing.Point(376, 64)
+		Me.btnExportFlatPatternUseFolder.Location = New System.Drawing.Point(486, 64)
 		Me.btnExportFlatPatternUseFolder.Name = "btnExportFlatPatternUseFolder"
 		Me.btnExportFlatPatternUseFolder.Size = New System.Drawing.Size(84, 24)
 		Me.btnExportFlatPatternUseFolder.TabIndex = 3
@@ -1624,7 +1627,7 @@ Partial Class Form1
 		Me.GroupBox16.Controls.Add(Me.chkConfigNameSufix)
 		Me.GroupBox16.Location = New System.Drawing.Point(6, 162)
 		Me.GroupBox16.Name = "GroupBox16"
-		Me.GroupBox16.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox16.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox16.TabIndex = 2
 		Me.GroupBox16.Text = "Options"
 		'
@@ -1679,7 +1682,7 @@ Partial Class Form1
 		Me.GroupBox18.Controls.Add(Me.chkConfigToVRML)
 		Me.GroupBox18.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox18.Name = "GroupBox18"
-		Me.GroupBox18.Size = New System.Drawing.Size(470, 168)
+		Me.GroupBox18.Size = New System.Drawing.Size(580, 168)
 		Me.GroupBox18.TabIndex = 0
 		Me.GroupBox18.Text = "Save Each Configuration As"
 		'
@@ -1739,7 +1742,7 @@ Partial Class Form1
 		'
 		'chkConfigToParasolid
 		'
-		Me.chkConfigToParasolid.Location = New System.Drawing.Point(240, 18)
+		Me.chkConfigToParasolid.Location = New System.Drawing.Point(300, 18)
 		Me.chkConfigToParasolid.Name = "chkConfigToParasolid"
 		Me.chkConfigToParasolid.Size = New System.Drawing.Size(210, 20)
 		Me.chkConfigToParasolid.TabIndex = 6
@@ -1748,7 +1751,7 @@ Partial Class Form1
 		'
 		'chkConfigToSTEP
 		'
-		Me.chkConfigToSTEP.Location = New System.Drawing.Point(240, 42)
+		Me.chkConfigToSTEP.Location = New System.Drawing.Point(300, 42)
 		Me.chkConfigToSTEP.Name = "chkConfigToSTEP"
 		Me.chkConfigToSTEP.Size = New System.Drawing.Size(210, 20)
 		Me.chkConfigToSTEP.TabIndex = 7
@@ -1757,7 +1760,7 @@ Partial Class Form1
 		'
 		'chkConfigToSTL
 		'
-		Me.chkConfigToSTL.Location = New System.Drawing.Point(240, 66)
+		Me.chkConfigToSTL.Location = New System.Drawing.Point(300, 66)
 		Me.chkConfigToSTL.Name = "chkConfigToSTL"
 		Me.chkConfigToSTL.Size = New System.Drawing.Size(210, 20)
 		Me.chkConfigToSTL.TabIndex = 8
@@ -1766,7 +1769,7 @@ Partial Class Form1
 		'
 		'chkConfigToTif
 		'
-		Me.chkConfigToTif.Location = New System.Drawing.Point(240, 90)
+		Me.chkConfigToTif.Location = New System.Drawing.Point(300, 90)
 		Me.chkConfigToTif.Name = "chkConfigToTif"
 		Me.chkConfigToTif.Size = New System.Drawing.Size(210, 20)
 		Me.chkConfigToTif.TabIndex = 9
@@ -1775,7 +1778,7 @@ Partial Class Form1
 		'
 		'chkConfigToVRML
 		'
-		Me.chkConfigToVRML.Location = New System.Drawing.Point(240, 114)
+		Me.chkConfigToVRML.Location = New System.Drawing.Point(300, 114)
 		Me.chkConfigToVRML.Name = "chkConfigToVRML"
 		Me.chkConfigToVRML.Size = New System.Drawing.Size(210, 20)
 		Me.chkConfigToVRML.TabIndex = 10
@@ -1790,7 +1793,7 @@ Partial Class Form1
 		Me.GroupBox19.Controls.Add(Me.btnSaveConfig_UseFolder)
 		Me.GroupBox19.Location = New System.Drawing.Point(6, 180)
 		Me.GroupBox19.Name = "GroupBox19"
-		Me.GroupBox19.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox19.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox19.TabIndex = 1
 		Me.GroupBox19.Text = "File Location"
 		'
@@ -1817,12 +1820,12 @@ Partial Class Form1
 		'
 		Me.txtSaveConfig_UseFolder.Location = New System.Drawing.Point(10, 66)
 		Me.txtSaveConfig_UseFolder.Name = "txtSaveConfig_UseFolder"
-		Me.txtSaveConfig_UseFolder.Size = New System.Drawing.Size(360, 20)
+		Me.txtSaveConfig_UseFolder.Size = New System.Drawing.Size(470, 20)
 		Me.txtSaveConfig_UseFolder.TabIndex = 2
 		'
 		'btnSaveConfig_UseFolder
 		'
-		Me.btnSaveConfig_UseFolder.Location = New System.Drawing.Point(376, 64)
+		Me.btnSaveConfig_UseFolder.Location = New System.Drawing.Point(486, 64)
 		Me.btnSaveConfig_UseFolder.Name = "btnSaveConfig_UseFolder"
 		Me.btnSaveConfig_UseFolder.Size = New System.Drawing.Size(84, 24)
 		Me.btnSaveConfig_UseFolder.TabIndex = 3
@@ -1835,7 +1838,7 @@ Partial Class Form1
 		Me.GroupBox17.Controls.Add(Me.chkSaveConfig_DeleteDesignTable)
 		Me.GroupBox17.Location = New System.Drawing.Point(6, 282)
 		Me.GroupBox17.Name = "GroupBox17"
-		Me.GroupBox17.Size = New System.Drawing.Size(470, 72)
+		Me.GroupBox17.Size = New System.Drawing.Size(580, 72)
 		Me.GroupBox17.TabIndex = 2
 		Me.GroupBox17.Text = "Options"
 		'
@@ -1873,7 +1876,7 @@ Partial Class Form1
 		Me.GroupBox26.Controls.Add(Me.btnSaveConfigAsDrawings_UseFolder)
 		Me.GroupBox26.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox26.Name = "GroupBox26"
-		Me.GroupBox26.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox26.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox26.TabIndex = 0
 		Me.GroupBox26.Text = "File Location"
 		'
@@ -1900,12 +1903,12 @@ Partial Class Form1
 		'
 		Me.txtSaveConfigAsDrawings_UseFolder.Location = New System.Drawing.Point(10, 66)
 		Me.txtSaveConfigAsDrawings_UseFolder.Name = "txtSaveConfigAsDrawings_UseFolder"
-		Me.txtSaveConfigAsDrawings_UseFolder.Size = New System.Drawing.Size(360, 20)
+		Me.txtSaveConfigAsDrawings_UseFolder.Size = New System.Drawing.Size(470, 20)
 		Me.txtSaveConfigAsDrawings_UseFolder.TabIndex = 2
 		'
 		'btnSaveConfigAsDrawings_UseFolder
 		'
-		Me.btnSaveConfigAsDrawings_UseFolder.Location = New System.Drawing.Point(376, 64)
+		Me.btnSaveConfigAsDrawings_UseFolder.Location = New System.Drawing.Point(486, 64)
 		Me.btnSaveConfigAsDrawings_UseFolder.Name = "btnSaveConfigAsDrawings_UseFolder"
 		Me.btnSaveConfigAsDrawings_UseFolder.Size = New System.Drawing.Size(84, 24)
 		Me.btnSaveConfigAsDrawings_UseFolder.TabIndex = 3
@@ -1917,7 +1920,7 @@ Partial Class Form1
 		Me.GroupBox27.Controls.Add(Me.chkSaveConfigAsDrawings_PrefixWithFileName)
 		Me.GroupBox27.Location = New System.Drawing.Point(6, 108)
 		Me.GroupBox27.Name = "GroupBox27"
-		Me.GroupBox27.Size = New System.Drawing.Size(470, 48)
+		Me.GroupBox27.Size = New System.Drawing.Size(580, 48)
 		Me.GroupBox27.TabIndex = 1
 		Me.GroupBox27.Text = "Options"
 		'
@@ -1950,7 +1953,7 @@ Partial Class Form1
 		Me.GroupBox22.Controls.Add(Me.chkBottom)
 		Me.GroupBox22.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox22.Name = "GroupBox22"
-		Me.GroupBox22.Size = New System.Drawing.Size(230, 192)
+		Me.GroupBox22.Size = New System.Drawing.Size(285, 192)
 		Me.GroupBox22.TabIndex = 0
 		Me.GroupBox22.Text = "Views"
 		'
@@ -2021,9 +2024,9 @@ Partial Class Form1
 		'
 		Me.GroupBox21.Controls.Add(Me.chkView_JPEG)
 		Me.GroupBox21.Controls.Add(Me.chkView_TIF)
-		Me.GroupBox21.Location = New System.Drawing.Point(246, 6)
+		Me.GroupBox21.Location = New System.Drawing.Point(297, 6)
 		Me.GroupBox21.Name = "GroupBox21"
-		Me.GroupBox21.Size = New System.Drawing.Size(230, 72)
+		Me.GroupBox21.Size = New System.Drawing.Size(285, 72)
 		Me.GroupBox21.TabIndex = 1
 		Me.GroupBox21.Text = "Image File Type"
 		'
@@ -2053,7 +2056,7 @@ Partial Class Form1
 		Me.GroupBox20.Controls.Add(Me.btnView_UseFolder)
 		Me.GroupBox20.Location = New System.Drawing.Point(6, 204)
 		Me.GroupBox20.Name = "GroupBox20"
-		Me.GroupBox20.Size = New System.Drawing.Size(470, 96)
+		Me.GroupBox20.Size = New System.Drawing.Size(580, 96)
 		Me.GroupBox20.TabIndex = 2
 		Me.GroupBox20.Text = "File Location"
 		'
@@ -2080,12 +2083,12 @@ Partial Class Form1
 		'
 		Me.txtView_UseFolder.Location = New System.Drawing.Point(10, 66)
 		Me.txtView_UseFolder.Name = "txtView_UseFolder"
-		Me.txtView_UseFolder.Size = New System.Drawing.Size(360, 20)
+		Me.txtView_UseFolder.Size = New System.Drawing.Size(470, 20)
 		Me.txtView_UseFolder.TabIndex = 2
 		'
 		'btnView_UseFolder
 		'
-		Me.btnView_UseFolder.Location = New System.Drawing.Point(376, 64)
+		Me.btnView_UseFolder.Location = New System.Drawing.Point(486, 64)
 		Me.btnView_UseFolder.Name = "btnView_UseFolder"
 		Me.btnView_UseFolder.Size = New System.Drawing.Size(84, 24)
 		Me.btnView_UseFolder.TabIndex = 3
@@ -2144,7 +2147,7 @@ Partial Class Form1
 		Me.GroupBox8.Controls.Add(Me.radBOM_AllConfigurations)
 		Me.GroupBox8.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox8.Name = "GroupBox8"
-		Me.GroupBox8.Size = New System.Drawing.Size(470, 72)
+		Me.GroupBox8.Size = New System.Drawing.Size(580, 72)
 		Me.GroupBox8.TabIndex = 0
 		Me.GroupBox8.Text = "Configurations"
 		'
@@ -2172,7 +2175,7 @@ Partial Class Form1
 		Me.ListBoxTempBOM.FormattingEnabled = True
 		Me.ListBoxTempBOM.Location = New System.Drawing.Point(6, 84)
 		Me.ListBoxTempBOM.Name = "ListBoxTempBOM"
-		Me.ListBoxTempBOM.Size = New System.Drawing.Size(470, 95)
+		Me.ListBoxTempBOM.Size = New System.Drawing.Size(580, 95)
 		Me.ListBoxTempBOM.TabIndex = 1
 		Me.ListBoxTempBOM.Visible = False
 		'
@@ -2189,7 +2192,7 @@ Partial Class Form1
 		Me.GroupBox28.Controls.Add(Me.radVisibility_MakeAllComponentsVisible)
 		Me.GroupBox28.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox28.Name = "GroupBox28"
-		Me.GroupBox28.Size = New System.Drawing.Size(470, 72)
+		Me.GroupBox28.Size = New System.Drawing.Size(580, 72)
 		Me.GroupBox28.TabIndex = 0
 		Me.GroupBox28.Text = "Visibility"
 		'
@@ -2235,7 +2238,7 @@ Partial Class Form1
 		Me.GroupBox34.Controls.Add(Me.txtGenerate_Assembly__StartAtRow)
 		Me.GroupBox34.Location = New System.Drawing.Point(6, 6)
 		Me.GroupBox34.Name = "GroupBox34"
-		Me.GroupBox34.Size = New System.Drawing.Size(470, 104)
+		Me.GroupBox34.Size = New System.Drawing.Size(580, 104)
 		Me.GroupBox34.TabIndex = 0
 		Me.GroupBox34.Text = "Source Excel File"
 		'
@@ -2243,12 +2246,12 @@ Partial Class Form1
 		'
 		Me.txtGenerate_Assembly__Select_Source_ExcelFile.Location = New System.Drawing.Point(10, 20)
 		Me.txtGenerate_Assembly__Select_Source_ExcelFile.Name = "txtGenerate_Assembly__Select_Source_ExcelFile"
-		Me.txtGenerate_Assembly__Select_Source_ExcelFile.Size = New System.Drawing.Size(360, 20)
+		Me.txtGenerate_Assembly__Select_Source_ExcelFile.Size = New System.Drawing.Size(470, 20)
 		Me.txtGenerate_Assembly__Select_Source_ExcelFile.TabIndex = 0
 		'
 		'btnGenerate_Assembly__Select_Source_ExcelFile
 		'
-		Me.btnGenerate_Assembly__Select_Source_ExcelFile.Location = New System.Drawing.Point(376, 18)
+		Me.btnGenerate_Assembly__Select_Source_ExcelFile.Location = New System.Drawing.Point(486, 18)
 		Me.btnGenerate_Assembly__Select_Source_ExcelFile.Name = "btnGenerate_Assembly__Select_Source_ExcelFile"
 		Me.btnGenerate_Assembly__Select_Source_ExcelFile.Size = New System.Drawing.Size(84, 24)
 		Me.btnGenerate_Assembly__Select_Source_ExcelFile.TabIndex = 1
@@ -2293,7 +2296,7 @@ Partial Class Form1
 		Me.grpSheetOptions.Controls.Add(Me.radAllSheets)
 		Me.grpSheetOptions.Controls.Add(Me.radSpecifySheetNumber)
 		Me.grpSheetOptions.Controls.Add(Me.txtSpecifySheetNumber)
-		Me.grpSheetOptions.Location = New System.Drawing.Point(492, 534)
+		Me.grpSheetOptions.Location = New System.Drawing.Point(472, 534)
 		Me.grpSheetOptions.Name = "grpSheetOptions"
 		Me.grpSheetOptions.Size = New System.Drawing.Size(236, 104)
 		Me.grpSheetOptions.TabIndex = 2
@@ -2341,9 +2344,9 @@ Partial Class Form1
 		Me.GroupBox29.Controls.Add(Me.txtFileCountBeforeRestartSW)
 		Me.GroupBox29.Controls.Add(Me.Label35)
 		Me.GroupBox29.Controls.Add(Me.txtSWPath)
-		Me.GroupBox29.Location = New System.Drawing.Point(734, 534)
+		Me.GroupBox29.Location = New System.Drawing.Point(714, 534)
 		Me.GroupBox29.Name = "GroupBox29"
-		Me.GroupBox29.Size = New System.Drawing.Size(250, 104)
+		Me.GroupBox29.Size = New System.Drawing.Size(357, 104)
 		Me.GroupBox29.TabIndex = 3
 		Me.GroupBox29.Text = "SolidWorks"
 		'
@@ -2383,7 +2386,7 @@ Partial Class Form1
 		'
 		Me.txtSWPath.Location = New System.Drawing.Point(70, 70)
 		Me.txtSWPath.Name = "txtSWPath"
-		Me.txtSWPath.Size = New System.Drawing.Size(170, 20)
+		Me.txtSWPath.Size = New System.Drawing.Size(277, 20)
 		Me.txtSWPath.TabIndex = 4
 		'
 		'TableLayoutPanel1
@@ -2397,7 +2400,7 @@ Partial Class Form1
 		Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
 		Me.TableLayoutPanel1.RowCount = 1
 		Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-		Me.TableLayoutPanel1.Size = New System.Drawing.Size(150, 40)
+		Me.TableLayoutPanel1.Size = New System.Drawing.Size(149, 40)
 		Me.TableLayoutPanel1.TabIndex = 4
 		'
 		'PictureBox1
@@ -2421,11 +2424,11 @@ Partial Class Form1
 		Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
 		Me.TableLayoutPanel2.Controls.Add(Me.PictureBox2, 0, 0)
 		Me.TableLayoutPanel2.Controls.Add(Me.lblHide2, 1, 0)
-		Me.TableLayoutPanel2.Location = New System.Drawing.Point(166, 646)
+		Me.TableLayoutPanel2.Location = New System.Drawing.Point(161, 646)
 		Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
 		Me.TableLayoutPanel2.RowCount = 1
 		Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-		Me.TableLayoutPanel2.Size = New System.Drawing.Size(150, 40)
+		Me.TableLayoutPanel2.Size = New System.Drawing.Size(149, 40)
 		Me.TableLayoutPanel2.TabIndex = 5
 		'
 		'PictureBox2
@@ -2449,11 +2452,11 @@ Partial Class Form1
 		Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
 		Me.TableLayoutPanel3.Controls.Add(Me.PictureBox3, 0, 0)
 		Me.TableLayoutPanel3.Controls.Add(Me.lblHide3, 1, 0)
-		Me.TableLayoutPanel3.Location = New System.Drawing.Point(324, 646)
+		Me.TableLayoutPanel3.Location = New System.Drawing.Point(314, 646)
 		Me.TableLayoutPanel3.Name = "TableLayoutPanel3"
 		Me.TableLayoutPanel3.RowCount = 1
 		Me.TableLayoutPanel3.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-		Me.TableLayoutPanel3.Size = New System.Drawing.Size(150, 40)
+		Me.TableLayoutPanel3.Size = New System.Drawing.Size(149, 40)
 		Me.TableLayoutPanel3.TabIndex = 6
 		'
 		'PictureBox3
@@ -2472,7 +2475,7 @@ Partial Class Form1
 		'
 		'btnStartBatch
 		'
-		Me.btnStartBatch.Location = New System.Drawing.Point(492, 648)
+		Me.btnStartBatch.Location = New System.Drawing.Point(472, 648)
 		Me.btnStartBatch.Name = "btnStartBatch"
 		Me.btnStartBatch.Size = New System.Drawing.Size(100, 30)
 		Me.btnStartBatch.TabIndex = 7
@@ -2481,7 +2484,7 @@ Partial Class Form1
 		'
 		'btnExit
 		'
-		Me.btnExit.Location = New System.Drawing.Point(598, 648)
+		Me.btnExit.Location = New System.Drawing.Point(578, 648)
 		Me.btnExit.Name = "btnExit"
 		Me.btnExit.Size = New System.Drawing.Size(100, 30)
 		Me.btnExit.TabIndex = 8
@@ -2490,7 +2493,7 @@ Partial Class Form1
 		'
 		'btnOptions
 		'
-		Me.btnOptions.Location = New System.Drawing.Point(704, 648)
+		Me.btnOptions.Location = New System.Drawing.Point(684, 648)
 		Me.btnOptions.Name = "btnOptions"
 		Me.btnOptions.Size = New System.Drawing.Size(100, 30)
 		Me.btnOptions.TabIndex = 9
@@ -2499,7 +2502,7 @@ Partial Class Form1
 		'
 		'btnr
 		'
-		Me.btnr.Location = New System.Drawing.Point(810, 648)
+		Me.btnr.Location = New System.Drawing.Point(790, 648)
 		Me.btnr.Name = "btnr"
 		Me.btnr.Size = New System.Drawing.Size(100, 30)
 		Me.btnr.TabIndex = 10
@@ -2510,7 +2513,7 @@ Partial Class Form1
 		'Image1
 		'
 		Me.Image1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-		Me.Image1.Location = New System.Drawing.Point(944, 644)
+		Me.Image1.Location = New System.Drawing.Point(1031, 644)
 		Me.Image1.Name = "Image1"
 		Me.Image1.Size = New System.Drawing.Size(40, 40)
 		Me.Image1.TabStop = False
@@ -2537,7 +2540,7 @@ Partial Class Form1
 		'Form1
 		'
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
-		Me.ClientSize = New System.Drawing.Size(992, 722)
+		Me.ClientSize = New System.Drawing.Size(1079, 722)
 		Me.Controls.Add(Me.StatusStrip1)
 		Me.Controls.Add(Me.Image1)
 		Me.Controls.Add(Me.btnr)
