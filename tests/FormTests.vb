@@ -1,0 +1,191 @@
+Imports System.Reflection
+Imports Ionic.Zip
+
+''' <summary>
+''' The main window's own sources (Drag and Drop, Search Folder) and the Zip action, run through
+''' Form1 and btnStartBatch as a user runs them.
+''' </summary>
+Public Class FormTests
+
+    ''' <summary>Selects the tab page with this caption.</summary>
+    Friend Shared Sub Choose(ByVal tc As TabControl, ByVal sCaption As String)
+        tc.SelectedTab = tc.TabPages.Cast(Of TabPage).First(Function(p) p.Text = sCaption)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action and answers its file or folder dialog with its OK (Open) button, the file
+    ''' names typed into Mono's file name box first.
+    ''' </summary>
+    Private Shared Sub Picking(ByVal sFileNames As String, ByVal action As Action)
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                     If frm.Modal AndAlso Not TypeOf frm Is BatchPrintSW.Form1 Then
+                                         Dim ctls = AllControls(frm)
+                                         Dim cbo = ctls.Where(Function(c) c.GetType Is GetType(ComboBox)).ElementAtOrDefault(1)
+                                         If cbo IsNot Nothing Then cbo.Text = sFileNames
+                                         ctls.OfType(Of Button).First(Function(b) b.Text = "OK" OrElse b.Text = "Open").PerformClick()
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            action()
+        Finally
+            tmr.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child)
+            l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+
+    Private Shared Function GridPaths(ByVal dgv As DataGridView) As List(Of String)
+        Return dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+            Select(Function(r) CStr(r.Cells("Path and File Name").Value)).ToList
+    End Function
+
+    ''' <summary>Writes SolidWorks-named files into the folder and returns their paths.</summary>
+    Private Shared Function MakeFiles(ByVal sFolder As String, ParamArray sNames() As String) As String()
+        Return sNames.Select(Function(s)
+                                 Dim sFile As String = Path.Combine(sFolder, s)
+                                 Directory.CreateDirectory(Path.GetDirectoryName(sFile))
+                                 File.WriteAllText(sFile, "document " & s)
+                                 Return sFile
+                             End Function).ToArray
+    End Function
+
+    ''' <summary>Drag and Drop source with the given files, Zip action, zips into sZipFolder.</summary>
+    Private Shared Function ZipForm(ByVal sFiles() As String, ByVal sZipFolder As String, ByVal bIndividually As Boolean) As BatchPrintSW.Form1
+        Dim f = MainForm()
+        Choose(f.tabFileSelection, "Drag and Drop")
+        Choose(f.tabAction, "Zip")
+        f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
+        For Each s In sFiles
+            f.UserDGV_DragDrop.DataGridView1.Rows.Add(s)
+        Next
+        f.radZipFilesIndividually.Checked = bIndividually
+        f.radUseThisName.Checked = Not bIndividually
+        f.txtZipFileName.Text = "All"
+        f.txtZipFileLocation.Text = sZipFolder
+        Return f
+    End Function
+
+    Private Shared Function Statuses(ByVal f As BatchPrintSW.Form1) As List(Of String)
+        Return f.UserDGV1_BatchResults.DataGridView1.Rows.Cast(Of DataGridViewRow).
+            Select(Function(r) CStr(r.Cells("Status").Value)).ToList
+    End Function
+
+    <Fact>
+    Public Sub DroppedPickedAndPastedFilesFillTheList()
+        Dim f = MainForm()
+        Choose(f.tabFileSelection, "Drag and Drop")
+        Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDASM", "c.SLDDRW", "d.SLDPRT")
+        f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
+
+        ' A drop lands on the grid that fills the control.
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {sFiles(0), sFiles(1)}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.UserDGV_DragDrop.DataGridView1, {e})
+        Picking("""" & sFiles(2) & """", Sub() f.btnSelectFiles.PerformClick())
+        Clipboard.SetText(sFiles(3) & vbLf)
+        f.btnPaste.PerformClick()
+
+        Assert.Equal(sFiles, GridPaths(f.UserDGV_DragDrop.DataGridView1))
+    End Sub
+
+    <Fact>
+    Public Sub SearchFolderListsItsSolidWorksDocuments()
+        Dim f = MainForm()
+        Choose(f.tabFileSelection, "Search Folder")
+        Dim sFolder As String = TempFolder()
+        Dim sFiles = MakeFiles(sFolder, "a.SLDPRT", "b.sldasm", "notes.txt", Path.Combine("sub", "c.SLDDRW"))
+        f.txtSelectFolderSearchFoldersTab.Text = sFolder
+
+        f.chkUseSubFolders.Checked = False
+        Picking("", Sub() f.btnSelectFolderSearchFoldersTab.PerformClick())
+        Assert.Equal({sFiles(0), sFiles(1)}, GridPaths(f.UserDGV1_SearchFolders.DataGridView1))
+
+        f.chkUseSubFolders.Checked = True
+        Picking("", Sub() f.btnSelectFolderSearchFoldersTab.PerformClick())
+        Assert.Equal({sFiles(0), sFiles(1), sFiles(3)}, GridPaths(f.UserDGV1_SearchFolders.DataGridView1))
+    End Sub
+
+    <Fact>
+    Public Sub ZipWritesOneArchivePerFile()
+        Dim sZipFolder As String = TempFolder()
+        Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDASM")
+        Dim f = ZipForm(sFiles, sZipFolder, True)
+
+        Dim texts = Answering(Sub() f.btnStartBatch.PerformClick())
+
+        Assert.Empty(texts)
+        Assert.Equal({"Zipped OK.", "Zipped OK."}, Statuses(f))
+        Using z = ZipFile.Read(Path.Combine(sZipFolder, "a.zip"))
+            Assert.Equal({"a.SLDPRT"}, z.EntryFileNames)
+        End Using
+        Using z = ZipFile.Read(Path.Combine(sZipFolder, "b.zip"))
+            Assert.Equal({"b.SLDASM"}, z.EntryFileNames)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZipWritesOneNamedArchive()
+        Dim sZipFolder As String = TempFolder()
+        Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDASM")
+        Dim f = ZipForm(sFiles, sZipFolder, False)
+
+        Answering(Sub() f.btnStartBatch.PerformClick())
+
+        Assert.Equal({"Zipped OK.", "Zipped OK."}, Statuses(f))
+        Assert.Equal({"All.zip"}, Directory.GetFiles(sZipFolder).Select(Function(s) Path.GetFileName(s)))
+        Using z = ZipFile.Read(Path.Combine(sZipFolder, "All.zip"))
+            Assert.Equal({"a.SLDPRT", "b.SLDASM"}, z.EntryFileNames.OrderBy(Function(s) s))
+            Dim ms As New MemoryStream
+            z("b.SLDASM").Extract(ms)
+            Assert.Equal("document b.SLDASM", Text.Encoding.UTF8.GetString(ms.ToArray))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZipWithoutLocationGetsItsMessage()
+        Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT")
+        Dim f = ZipForm(sFiles, "", True)
+
+        Dim texts = Answering(Sub() f.btnStartBatch.PerformClick())
+
+        Assert.Contains(texts, Function(s) s.Contains("Please select Zip file location."))
+        Assert.Equal("Exit", f.btnExit.Text)
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsTheRunningBatch()
+        Dim sZipFolder As String = TempFolder()
+        Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDPRT", "c.SLDPRT")
+        Dim f = ZipForm(sFiles, sZipFolder, True)
+
+        ' The user presses Cancel once the first file is zipped.
+        Dim onStatus As DataColumnChangeEventHandler = Sub(sender, e)
+                                                           If CStr(e.ProposedValue) = "Zipped OK." Then f.btnExit.PerformClick()
+                                                       End Sub
+        Dim onBind As EventHandler = Sub(sender, e)
+                                         Dim dt = TryCast(f.UserDGV1_BatchResults.DataGridView1.DataSource, DataTable)
+                                         If dt IsNot Nothing Then AddHandler dt.ColumnChanged, onStatus
+                                     End Sub
+        AddHandler f.UserDGV1_BatchResults.DataGridView1.DataSourceChanged, onBind
+        Try
+            Answering(Sub() f.btnStartBatch.PerformClick())
+        Finally
+            RemoveHandler f.UserDGV1_BatchResults.DataGridView1.DataSourceChanged, onBind
+        End Try
+
+        Assert.Equal({"Zipped OK.", "Pending.", "Pending."}, Statuses(f))
+        Assert.Equal({"a.zip"}, Directory.GetFiles(sZipFolder).Select(Function(s) Path.GetFileName(s)))
+        Assert.Equal("Exit", f.btnExit.Text)
+        Assert.True(f.btnStartBatch.Enabled)
+    End Sub
+End Class
