@@ -359,29 +359,17 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Each picture shows or hides its tip panel; a click on a panel or its Hide label hides it.
+    ''' A click on a tip panel, on its picture or on its Hide label hides the panel.
     ''' </summary>
-    Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBox1.Click
-        TableLayoutPanel1.Visible = Not TableLayoutPanel1.Visible
-    End Sub
-
-    Private Sub PictureBox2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBox2.Click
-        TableLayoutPanel2.Visible = Not TableLayoutPanel2.Visible
-    End Sub
-
-    Private Sub PictureBox3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBox3.Click
-        TableLayoutPanel3.Visible = Not TableLayoutPanel3.Visible
-    End Sub
-
-    Private Sub TableLayoutPanel1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel1.Click, lblHide1.Click
+    Private Sub TableLayoutPanel1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel1.Click, PictureBox1.Click, lblHide1.Click
         TableLayoutPanel1.Visible = False
     End Sub
 
-    Private Sub TableLayoutPanel2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel2.Click, lblHide2.Click
+    Private Sub TableLayoutPanel2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel2.Click, PictureBox2.Click, lblHide2.Click
         TableLayoutPanel2.Visible = False
     End Sub
 
-    Private Sub TableLayoutPanel3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel3.Click, lblHide3.Click
+    Private Sub TableLayoutPanel3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TableLayoutPanel3.Click, PictureBox3.Click, lblHide3.Click
         TableLayoutPanel3.Visible = False
     End Sub
 

@@ -14,13 +14,16 @@ Public Class FormTests
 
     ''' <summary>
     ''' Runs the action and answers its file or folder dialog with its OK (Open) button, the file
-    ''' names typed into Mono's file name box first.
+    ''' names typed into Mono's file name box first. The dialog is left half a second to settle.
     ''' </summary>
     Private Shared Sub Picking(ByVal sFileNames As String, ByVal action As Action)
         Dim tmr As New Timer With {.Interval = 100}
+        Dim iTicks As Integer = 0
         AddHandler tmr.Tick, Sub()
                                  For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
                                      If frm.Modal AndAlso Not TypeOf frm Is BatchPrintSW.Form1 Then
+                                         iTicks += 1
+                                         If iTicks < 5 Then Exit Sub
                                          Dim ctls = AllControls(frm)
                                          Dim cbo = ctls.Where(Function(c) c.GetType Is GetType(ComboBox)).ElementAtOrDefault(1)
                                          If cbo IsNot Nothing Then cbo.Text = sFileNames
@@ -84,6 +87,7 @@ Public Class FormTests
     <Fact>
     Public Sub DroppedPickedAndPastedFilesFillTheList()
         Dim f = MainForm()
+        f.tabFilesSelection_BatchResults.SelectedIndex = 0
         Choose(f.tabFileSelection, "Drag and Drop")
         Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDASM", "c.SLDDRW", "d.SLDPRT")
         f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
@@ -101,6 +105,7 @@ Public Class FormTests
     <Fact>
     Public Sub SearchFolderListsItsSolidWorksDocuments()
         Dim f = MainForm()
+        f.tabFilesSelection_BatchResults.SelectedIndex = 0
         Choose(f.tabFileSelection, "Search Folder")
         Dim sFolder As String = TempFolder()
         Dim sFiles = MakeFiles(sFolder, "a.SLDPRT", "b.sldasm", "notes.txt", Path.Combine("sub", "c.SLDDRW"))
@@ -108,6 +113,7 @@ Public Class FormTests
 
         f.chkUseSubFolders.Checked = False
         Picking("", Sub() f.btnSelectFolderSearchFoldersTab.PerformClick())
+        Assert.Equal(sFolder & Path.DirectorySeparatorChar, f.txtSelectFolderSearchFoldersTab.Text)
         Assert.Equal({sFiles(0), sFiles(1)}, GridPaths(f.UserDGV1_SearchFolders.DataGridView1))
 
         f.chkUseSubFolders.Checked = True

@@ -29,16 +29,21 @@ Public Class TrialTests
         f.txtZipFileLocation.Text = sZipFolder
         f.UserDGV1_BatchResults.DataGridView1.DataSource = Nothing
 
+        Const sKey As String = "HKEY_CURRENT_USER\Software\BatchPrintSW"
+        Dim oFirstUse As Object = Registry.GetValue(sKey, "FirstUse", Nothing)
+        Registry.SetValue(sKey, "FirstUse", Today.AddDays(-31).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture))
         Dim texts As List(Of String)
-        Using oKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\BatchPrintSW")
-            Dim oFirstUse As Object = oKey.GetValue("FirstUse")
-            oKey.SetValue("FirstUse", Today.AddDays(-31).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture))
-            Try
-                texts = Answering(Sub() f.btnStartBatch.PerformClick())
-            Finally
-                If oFirstUse Is Nothing Then oKey.DeleteValue("FirstUse") Else oKey.SetValue("FirstUse", oFirstUse)
-            End Try
-        End Using
+        Try
+            texts = Answering(Sub() f.btnStartBatch.PerformClick())
+        Finally
+            If oFirstUse Is Nothing Then
+                Using oKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\BatchPrintSW", True)
+                    oKey.DeleteValue("FirstUse")
+                End Using
+            Else
+                Registry.SetValue(sKey, "FirstUse", oFirstUse)
+            End If
+        End Try
 
         Assert.Contains(texts, Function(s) s.Contains("The 30-day trial period is over."))
         Assert.Equal(0, f.UserDGV1_BatchResults.DataGridView1.Rows.Count)
