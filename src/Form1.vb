@@ -97,6 +97,8 @@ Partial Public Class Form1
         ' Both file lists hold one column, read by the batch as "Path and File Name".
         UserDGV_DragDrop.DataGridView1.Columns.Add("Path and File Name", "Path and File Name")
         UserDGV1_SearchFolders.DataGridView1.Columns.Add("Path and File Name", "Path and File Name")
+        UserDGV_DragDrop.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+        UserDGV1_SearchFolders.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         UserDGV_DragDrop.AllowDrop = True
 
         ResetInterface()
