@@ -194,4 +194,25 @@ Public Class FormTests
         Assert.Equal("Exit", f.btnExit.Text)
         Assert.True(f.btnStartBatch.Enabled)
     End Sub
+
+    <Fact>
+    Public Sub CancelStopsWatchingTheExcelFolder()
+        Dim f = ZipForm({}, TempFolder(), True)
+        Choose(f.tabFileSelection, "Load List from Excel Auto")
+        f.txtLoad_List_from_Excel_Auto__Select_Folder.Text = TempFolder()
+        f.txtLoad_List_from_Excel_Auto__Move_Excel_After.Text = TempFolder()
+        f.txtLoad_List_from_Excel_Auto__ReadSheetNumber.Text = "1"
+        f.txtLoad_List_from_Excel_Auto__ReadLookUpColumn.Text = "A"
+        f.txtLoad_List_from_Excel_Auto__ReadStartAtRow.Text = "1"
+
+        Answering(Sub() f.btnStartBatch.PerformClick())
+        Assert.True(f.Timer1.Enabled)
+        Assert.False(f.btnStartBatch.Enabled)
+        f.btnExit.PerformClick()
+
+        Assert.False(f.Timer1.Enabled)
+        Assert.True(f.btnStartBatch.Enabled)
+        Assert.Equal("Exit", f.btnExit.Text)
+        Assert.Equal("Ready", f.ToolStripStatusLabel1.Text)
+    End Sub
 End Class
