@@ -60,6 +60,9 @@ Partial Class Form1
 		Me.Label60 = New System.Windows.Forms.Label()
 		Me.txtLoad_List_from_Excel_Auto__ReadStartAtRow = New System.Windows.Forms.TextBox()
 		Me.GroupBox37 = New System.Windows.Forms.GroupBox()
+		Me.GroupBox36 = New System.Windows.Forms.GroupBox()
+		Me.radLoad_List_from_Excel_Auto__Duplicates = New System.Windows.Forms.RadioButton()
+		Me.RadioButton2 = New System.Windows.Forms.RadioButton()
 		Me.txtLoad_List_from_Excel_Auto__Move_Excel_After = New System.Windows.Forms.TextBox()
 		Me.btnLoad_List_from_Excel_Auto__Select_Folder_Move_Excel = New System.Windows.Forms.Button()
 		Me.TabPage4 = New System.Windows.Forms.TabPage()
@@ -579,6 +582,7 @@ Partial Class Form1
 		'
 		Me.TabPage23.Controls.Add(Me.GroupBox35)
 		Me.TabPage23.Controls.Add(Me.GroupBox37)
+		Me.TabPage23.Controls.Add(Me.GroupBox36)
 		Me.TabPage23.Name = "TabPage23"
 		Me.TabPage23.TabIndex = 2
 		Me.TabPage23.Text = "Load List from Excel Auto"
@@ -672,6 +676,35 @@ Partial Class Form1
 		Me.GroupBox37.Size = New System.Drawing.Size(428, 52)
 		Me.GroupBox37.TabIndex = 1
 		Me.GroupBox37.Text = "Move Excel Files after Reading to"
+		'
+		'GroupBox36
+		'
+		Me.GroupBox36.Controls.Add(Me.radLoad_List_from_Excel_Auto__Duplicates)
+		Me.GroupBox36.Controls.Add(Me.RadioButton2)
+		Me.GroupBox36.Location = New System.Drawing.Point(6, 200)
+		Me.GroupBox36.Name = "GroupBox36"
+		Me.GroupBox36.Size = New System.Drawing.Size(428, 48)
+		Me.GroupBox36.TabIndex = 2
+		Me.GroupBox36.Text = "Duplicates"
+		'
+		'radLoad_List_from_Excel_Auto__Duplicates
+		'
+		Me.radLoad_List_from_Excel_Auto__Duplicates.Checked = True
+		Me.radLoad_List_from_Excel_Auto__Duplicates.Location = New System.Drawing.Point(10, 18)
+		Me.radLoad_List_from_Excel_Auto__Duplicates.Name = "radLoad_List_from_Excel_Auto__Duplicates"
+		Me.radLoad_List_from_Excel_Auto__Duplicates.Size = New System.Drawing.Size(200, 20)
+		Me.radLoad_List_from_Excel_Auto__Duplicates.TabIndex = 0
+		Me.radLoad_List_from_Excel_Auto__Duplicates.Text = "Process duplicates"
+		Me.radLoad_List_from_Excel_Auto__Duplicates.UseVisualStyleBackColor = True
+		'
+		'RadioButton2
+		'
+		Me.RadioButton2.Location = New System.Drawing.Point(220, 18)
+		Me.RadioButton2.Name = "RadioButton2"
+		Me.RadioButton2.Size = New System.Drawing.Size(200, 20)
+		Me.RadioButton2.TabIndex = 1
+		Me.RadioButton2.Text = "Skip duplicates"
+		Me.RadioButton2.UseVisualStyleBackColor = True
 		'
 		'txtLoad_List_from_Excel_Auto__Move_Excel_After
 		'
