@@ -17,30 +17,30 @@ Namespace SwConst
     End Enum
 
     Public Enum swUserPreferenceDoubleValue_e
-        swSTLDeviation = 0
-        swSTLAngleTolerance = 0
+        swSTLDeviation = 2
+        swSTLAngleTolerance = 3
     End Enum
 
     Public Enum swUserPreferenceIntegerValue_e
         swDxfVersion = 0
-        swDxfOutputNoScale = 0
-        swStepAP = 0
+        swDxfOutputNoScale = 136
+        swStepAP = 75
     End Enum
 
     Public Enum swUserPreferenceStringValue_e
-        swFileSaveAsCoordinateSystem = 0
+        swFileSaveAsCoordinateSystem = 16
     End Enum
 
     Public Enum swUserPreferenceToggle_e
-        swIGESComponentsIntoOneFile = 0
-        swIGESExportAsWireframe = 0
-        swIGESExportFreeCurves = 0
-        swIGESExportSketchEntities = 0
-        swIGESExportSolidAndSurface = 0
-        swIGESHighTrimCurveAccuracy = 0
-        swSTLBinaryFormat = 0
-        swSTLCheckForInterference = 0
-        swSTLComponentsIntoOneFile = 0
-        swSTLDontTranslateToPositive = 0
+        swIGESComponentsIntoOneFile = 109
+        swIGESExportAsWireframe = 186
+        swIGESExportFreeCurves = 185
+        swIGESExportSketchEntities = 108
+        swIGESExportSolidAndSurface = 184
+        swIGESHighTrimCurveAccuracy = 107
+        swSTLBinaryFormat = 69
+        swSTLCheckForInterference = 73
+        swSTLComponentsIntoOneFile = 72
+        swSTLDontTranslateToPositive = 71
     End Enum
 End Namespace

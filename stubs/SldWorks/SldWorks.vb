@@ -12,13 +12,14 @@ Partial Public Class SldWorks
     Private Shared s_oOpenDocs As New List(Of ModelDoc)
     Private Shared s_oActiveDoc As ModelDoc
     Private Shared s_oToggles As New Dictionary(Of Integer, Boolean)
-    Private Shared s_oIntegers As New Dictionary(Of Integer, Integer)
+    ''' <summary>Integer options, preset to SolidWorks' defaults: DXF version R2000 (swDxfVersion 0 = 3), STEP AP214 (swStepAP 75 = 214).</summary>
+    Private Shared s_oIntegers As New Dictionary(Of Integer, Integer) From {{0, 3}, {75, 214}}
     Private Shared s_oDoubles As New Dictionary(Of Integer, Double)
 
     ''' <summary>The options the exports read (SolidWorks' own numbers, as in src/SwConst.vb).</summary>
     Friend Const swDxfVersion As Integer = 0
-    Friend Const swDxfOutputNoScale As Integer = 0
-    Friend Const swSTLBinaryFormat As Integer = 0
+    Friend Const swDxfOutputNoScale As Integer = 136
+    Friend Const swSTLBinaryFormat As Integer = 69
 
     Private Declare Function readlink Lib "libc" (ByVal path As String, ByVal buf As Byte(), ByVal bufsiz As IntPtr) As IntPtr
 
