@@ -1,6 +1,6 @@
 ' SolidWorks stand-in: the application object that CreateObject("SldWorks.Application[.30]") and
 ' the program's GetObject stand-in return. The open documents are those named on the command line of
-' the running stand-in program SLDWORKS (read from /proc/<pid>/cmdline; the first named is the
+' the running stand-in program SLDWORKS (read from /proc/PID/cmdline; the first named is the
 ' active one), plus those opened through OpenDoc6. Other files of the stand-in add members (Partial).
 
 ''' <summary>The SolidWorks application (ProgId "SldWorks.Application").</summary>
@@ -30,7 +30,8 @@ Partial Public Class SldWorks
     Friend ReadOnly Property OpenDocs As List(Of ModelDoc)
         Get
             Dim oProcesses() As Process = Process.GetProcessesByName("SLDWORKS")
-            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Min(Function(p) p.Id))
+            ' With more than one session, the one this program started is taken, else the oldest.
+            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Select(Function(p) p.Id).OrderBy(Function(i) If(ParentId(i) = Process.GetCurrentProcess.Id, 0, 1)).ThenBy(Function(i) i).First)
             If iPid <> s_iPid Then
                 s_iPid = iPid
                 s_oOpenDocs = New List(Of ModelDoc)
@@ -52,6 +53,16 @@ Partial Public Class SldWorks
             Return s_oOpenDocs
         End Get
     End Property
+
+    ''' <summary>The parent process id (4th field of /proc/PID/stat), 0 when the process is gone.</summary>
+    Private Shared Function ParentId(ByVal iPid As Integer) As Integer
+        Try
+            Dim sStat As String = File.ReadAllText("/proc/" & iPid & "/stat")
+            Return CInt(sStat.Substring(sStat.LastIndexOf(")"c) + 2).Split(" "c)(1))
+        Catch ex As IOException
+            Return 0
+        End Try
+    End Function
 
     ''' <summary>An open document by full path or by file name.</summary>
     Friend Function FindDoc(ByVal sName As String) As ModelDoc
