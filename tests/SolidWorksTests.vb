@@ -140,6 +140,27 @@ Public Class SolidWorksTests
     End Sub
 
     <Fact>
+    Public Sub RestartsSolidWorksAfterTheGivenFileCount()
+        Dim d As String = MakeDocs()
+        Dim p = StartSW(Path.Combine(d, "Plate.SLDPRT"), Path.Combine(d, "Washer.SLDPRT"))
+        Dim f = ConvertForm("All Open Documents", MainForm.chkSaveToSTEP)
+        f.txtFileCountBeforeRestartSW.Text = "1"
+        f.txtSWPath.Text = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS")
+        Try
+            Answering(Sub() f.btnStartBatch.PerformClick())
+
+            Assert.Equal({"Plate.SLDPRT Converted OK.", "Washer.SLDPRT Converted OK."}, Results(f))
+            Assert.True(p.HasExited)
+            Assert.True(File.Exists(Path.Combine(d, "Washer.step")))
+        Finally
+            f.txtFileCountBeforeRestartSW.Text = ""
+            For Each x In Process.GetProcessesByName("SLDWORKS").Where(Function(o) o.Id = p.Id OrElse File.ReadAllText("/proc/" & o.Id & "/stat").Contains(") S " & Process.GetCurrentProcess.Id & " "))
+                x.Kill()
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StartWithoutSolidWorksAsksToStartIt()
         Dim f = ConvertForm("All Open Documents", MainForm.chkSaveToSTEP)
 
