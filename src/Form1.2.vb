@@ -198,6 +198,9 @@ Do_NotCheck:
             m_cBatch.dtFiles = New DataTable
             m_cBatch.dtFiles.Columns.Add("Path and File Name", GetType(String))
 
+            ' The action's settings below may reach SolidWorks (Convert's DWG preference): attach, else start it.
+            If tabAction.SelectedTab.Text <> "Zip" AndAlso Not m_cBatch.Get_SW(m_iYearVersion) Then m_cBatch.CreateSW(m_iYearVersion)
+
             ' Timer1 fires every 1000 ms. The form stays disabled afterwards, because the reset at
             ' the end of this method skips this mode.
             Timer1.Interval = 1000
@@ -687,18 +690,24 @@ Do_NotCheck:
                 ' Any result other than 1 is treated as Excel not running.
                 If m_cExcel.ConnectToExcel(True, True, True, True) <> 1 Then
                     MsgBox("Excel is not running! Open an Excel file and try again.")
+                    ResetInterface()
+                    EnableInterface()
                     Exit Sub
                 End If
 
                 'Get the workbook and the active sheet, assign these to static references
                 If Not m_cExcel.GetWorkbookAndActiveSheet(sFolder) Then
                     MsgBox("Excel file not found! Open the Excel file and try again.")
+                    ResetInterface()
+                    EnableInterface()
                     Exit Sub
                 End If
 
                 ' CShort overflows above 32767, so the sheet number must stay within Short range.
                 If Not m_cExcel.GetSheet(CShort(txtReplace_Text__SheetNumber.Text), "") Then
                     MsgBox("Specified sheet number not found! Check the Excel file and try again.")
+                    ResetInterface()
+                    EnableInterface()
                     Exit Sub
                 End If
 
