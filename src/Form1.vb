@@ -98,6 +98,7 @@ Partial Public Class Form1
         UserDGV_DragDrop.DataGridView1.Columns.Add("Path and File Name", "Path and File Name")
         UserDGV1_SearchFolders.DataGridView1.Columns.Add("Path and File Name", "Path and File Name")
         UserDGV_DragDrop.AllowDrop = True
+        FillPlotDevices()
 
         ResetInterface()
         tabAction_Changed(Nothing, Nothing)
