@@ -39,11 +39,16 @@ Public Class PrintTests
         Directory.CreateDirectory(PRINTER_OUTPUT)
         Dim sBefore = Directory.GetFiles(PRINTER_OUTPUT)
         Dim oSW As Process = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"))
+        For i As Integer = 1 To 50
+            If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = oSW.Id) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
         Dim texts As List(Of String)
         Try
             texts = Answering(Sub() f.btnStartBatch.PerformClick())
         Finally
             oSW.Kill()
+            oSW.WaitForExit()
         End Try
         ' Waits until the queue has sent every job and the printer holds at least iJobs of them.
         Dim sNew As String() = {}
