@@ -12,11 +12,12 @@ if ! dpkg -s cups cups-client >/dev/null 2>&1; then
     apt-get update -qq
     apt-get install -y -qq cups cups-client >/dev/null
 fi
-lpstat -r >/dev/null 2>&1 || cupsd
-for i in $(seq 50); do lpstat -r >/dev/null 2>&1 && break; sleep 0.2; done
+running() { lpstat -r 2>/dev/null | grep -q "scheduler is running"; }
+running || cupsd
+for i in $(seq 50); do running && break; sleep 0.2; done
 dotnet build Printer.vbproj -nologo -v q >/dev/null
 mkdir -p "$OUT"
-if ! kill -0 "$(cat /tmp/BatchPrintSW_Printer.pid 2>/dev/null)" 2>/dev/null; then
+if ! grep -qs Printer.exe "/proc/$(cat /tmp/BatchPrintSW_Printer.pid 2>/dev/null)/cmdline"; then
     nohup mono bin/Debug/net48/Printer.exe $PORT "$OUT" >/dev/null 2>&1 &
     echo $! > /tmp/BatchPrintSW_Printer.pid
 fi
