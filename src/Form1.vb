@@ -100,6 +100,7 @@ Partial Public Class Form1
         UserDGV_DragDrop.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         UserDGV1_SearchFolders.DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         UserDGV_DragDrop.AllowDrop = True
+        FillPlotDevices()
 
         ResetInterface()
         tabAction_Changed(Nothing, Nothing)
