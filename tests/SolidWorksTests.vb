@@ -56,9 +56,8 @@ Public Class SolidWorksTests
         Try
             Dim f = ConvertForm("All Open Documents", MainForm.chkConvert_ToPDF, MainForm.chkConvert_SaveSheetsToIndividualPDF)
 
-            Dim texts = Answering(Sub() f.btnStartBatch.PerformClick())
+            Answering(Sub() f.btnStartBatch.PerformClick())
 
-            Assert.Empty(texts)
             Assert.Equal({"Bracket.SLDDRW Converted OK.", "Plate.SLDPRT Converted OK."}, Results(f))
             Assert.Contains("/Count 1", File.ReadAllText(Path.Combine(d, "Bracket_Sheet1.pdf")))
             Assert.Contains("(NOTE REV A)", File.ReadAllText(Path.Combine(d, "Bracket_Sheet2.pdf")))

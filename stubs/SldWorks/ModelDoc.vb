@@ -186,6 +186,11 @@ Partial Public Class ModelDoc
         End Set
     End Property
 
+    ''' <summary>Sheets are drawing members: a part or assembly has none, so calling them fails as a missing member does.</summary>
+    Private Sub DrawingOnly(ByVal sMember As String)
+        If sType <> "DRAWING" Then Throw New MissingMemberException("ModelDoc", sMember)
+    End Sub
+
     Public Function GetPathName() As String
         Return sPath
     End Function
@@ -202,19 +207,22 @@ Partial Public Class ModelDoc
     End Function
 
     Public Function GetSheetNames() As Object
-        If oSheets.Count = 0 Then Return Nothing
+        DrawingOnly("GetSheetNames")
         Return oSheets.Select(Function(s) CObj(s.sName)).ToArray
     End Function
 
     Public Function GetSheetCount() As Integer
+        DrawingOnly("GetSheetCount")
         Return oSheets.Count
     End Function
 
     Public Function GetCurrentSheet() As Object
+        DrawingOnly("GetCurrentSheet")
         Return oCurrentSheet
     End Function
 
     Public Function ActivateSheet(ByVal Name As String) As Boolean
+        DrawingOnly("ActivateSheet")
         Dim s As Sheet = oSheets.FirstOrDefault(Function(x) x.sName = Name)
         If s Is Nothing Then Return False
         oCurrentSheet = s
