@@ -3,7 +3,7 @@
 '
 ' Document format (plain text, UTF-8, one record a line, fields separated by "|"; empty lines and
 ' lines starting with "#" are skipped; paths may be absolute or relative to the document's folder):
-'   SWDOC|<PART, ASSEMBLY or DRAWING>                     first line
+'   SWDOC|<PART, ASSEMBLY or DRAWING>                     first line (without it the extension decides)
 '   CONFIG|<name>[|active]                                 configurations; "active" marks the active
 '                                                          one (else the first)
 '   SHEET|<name>|<width m>|<height m>|<paper>|<scale>[|active]
@@ -37,7 +37,7 @@
 Partial Public Class ModelDoc
 
     Friend sPath As String
-    Friend sType As String = "PART"
+    Friend sType As String
     Friend bVisible As Boolean = True
     Friend oConfigurations As New List(Of Configuration)
     Friend oActiveConfiguration As Configuration
@@ -54,6 +54,7 @@ Partial Public Class ModelDoc
     ''' <summary>Reads a document file.</summary>
     Friend Shared Function Load(ByVal sFile As String) As ModelDoc
         Dim d As New ModelDoc With {.sPath = Path.GetFullPath(sFile)}
+        d.sType = If(sFile.ToUpperInvariant.EndsWith(".SLDASM"), "ASSEMBLY", If(sFile.ToUpperInvariant.EndsWith(".SLDDRW"), "DRAWING", "PART"))
         For Each sLine As String In File.ReadAllLines(sFile)
             If sLine.Trim = "" OrElse sLine.StartsWith("#") Then Continue For
             Dim f() As String = sLine.Split("|"c)
@@ -258,9 +259,9 @@ Partial Public Class ModelDoc
         Return oConfigurations.Remove(c)
     End Function
 
-    ''' <summary>A rebuild has nothing to recompute in a stand-in document: it succeeds when the document's file is still there.</summary>
+    ''' <summary>A stand-in document holds no model to recompute, so a rebuild always succeeds.</summary>
     Public Function ForceRebuild3(ByVal TopOnly As Boolean) As Boolean
-        Return File.Exists(sPath)
+        Return True
     End Function
 
     Public Function ForceRebuild() As Boolean

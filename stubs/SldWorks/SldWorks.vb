@@ -42,11 +42,13 @@ Partial Public Class SldWorks
                     Dim sCwd As String = If(n > 0, Text.Encoding.UTF8.GetString(buf, 0, n), "/")
                     For Each sArg As String In File.ReadAllText("/proc/" & iPid & "/cmdline").Split(ChrW(0)).Skip(1)
                         Dim sFile As String = Path.Combine(sCwd, sArg)
-                        If sArg <> "" AndAlso File.Exists(sFile) Then
+                        ' A document that is missing or cannot be read is not open.
+                        Try
                             Dim d As ModelDoc = ModelDoc.Load(sFile)
                             d.oApp = Me
                             s_oOpenDocs.Add(d)
-                        End If
+                        Catch ex As Exception
+                        End Try
                     Next
                 End If
             End If
