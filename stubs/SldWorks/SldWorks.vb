@@ -30,8 +30,9 @@ Partial Public Class SldWorks
     Friend ReadOnly Property OpenDocs As List(Of ModelDoc)
         Get
             Dim oProcesses() As Process = Process.GetProcessesByName("SLDWORKS")
-            ' With more than one session, the one this program started is taken, else the oldest.
-            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Select(Function(p) p.Id).OrderBy(Function(i) If(ParentId(i) = Process.GetCurrentProcess.Id, 0, 1)).ThenBy(Function(i) i).First)
+            ' With more than one session, the one this program started last is taken, else the oldest.
+            Dim iMe As Integer = Process.GetCurrentProcess.Id
+            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Select(Function(p) p.Id).OrderBy(Function(i) If(ParentId(i) = iMe, -i, i)).First)
             If iPid <> s_iPid Then
                 s_iPid = iPid
                 s_oOpenDocs = New List(Of ModelDoc)
