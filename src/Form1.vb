@@ -108,6 +108,7 @@ Partial Public Class Form1
         optUseFolderLoadList_CheckedChanged(Nothing, Nothing)
         radReplace_Text__1Pair_CheckedChanged(Nothing, Nothing)
         radUseInitialFileLocationConvertion_CheckedChanged(Nothing, Nothing)
+        FillBarCodeTypes()
     End Sub
 
     ''' <summary>
