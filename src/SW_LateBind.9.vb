@@ -83,8 +83,41 @@ Partial Public Class SW_LateBind
         Next
     End Sub
 
+    ''' <summary>
+    ''' Adds Component2 to the temporary BOM at Level, then its children one level deeper: every
+    ''' level when MultiMode is on, else only the top one. Level 0 is the root, which stands for
+    ''' the assembly itself and starts a fresh list.
+    ''' </summary>
     Private Sub TraverseComponent(ByRef oForm1 As Form1, ByVal Level As Integer, ByVal Component2 As Object, ByVal MultiMode As Boolean)
+        Dim oModel As Object
+        Dim sRevision As String = ""
+        Dim sDescription As String = ""
 
+        If Level = 0 Then
+            MasterPath = m_swModelDoc.GetPathName
+            TempName = Path.GetFileNameWithoutExtension(MasterPath)
+            oModel = m_swModelDoc
+        Else
+            ' A sub-assembly's child is named "SubAsm-1/Bolt-1"; only the last part names the item.
+            TempName = NewParseString(Component2.Name2, "/", True, 1)
+            oModel = Component2.GetModelDoc2
+        End If
+
+        ' The file's own custom properties; a component whose file was not found has none.
+        If Not oModel Is Nothing Then
+            sRevision = oModel.GetCustomInfoValue("", "Revision")
+            sDescription = oModel.GetCustomInfoValue("", "Description")
+        End If
+
+        MakeTempBOM(oForm1.ListBoxTempBOM, Level, Component2.GetPathName, TempName, Level.ToString,
+                    Path.GetFileNameWithoutExtension(Component2.GetPathName), sRevision, sDescription,
+                    Component2.ReferencedConfiguration, "", "")
+
+        If Level = 0 Or MultiMode Then
+            For Each oChild As Object In Component2.GetChildren
+                TraverseComponent(oForm1, Level + 1, oChild, MultiMode)
+            Next
+        End If
     End Sub
 
     ''' <summary>
@@ -167,14 +200,15 @@ Partial Public Class SW_LateBind
         k = ListBoxTempBOM.Items.Count - 1
 
         ' Two names are treated as the same item when their text before the last hyphen matches.
-        ' The later entry is blanked and counted into the earlier one.
-        For i = 1 To ListBoxTempBOM.Items.Count - 1
+        ' The later entry is blanked and counted into the earlier one. Items sit at the odd
+        ' indexes, each after its catalogued full name.
+        For i = 1 To ListBoxTempBOM.Items.Count - 1 Step 2
             If ListBoxTempBOM.Items(i).SubItems(0).ToString <> "" Then
-                For j = i + 1 To k
+                For j = i + 2 To k Step 2
                     If ListBoxTempBOM.Items(j).SubItems(0).ToString <> "" Then
                         If NewParseString(ListBoxTempBOM.Items(i).SubItems(0).ToString, "-", True, 0) = NewParseString(ListBoxTempBOM.Items(j).SubItems(0).ToString, "-", True, 0) Then
-                            ListBoxTempBOM.Items(i).SubItems(2) = CInt(ListBoxTempBOM.Items(i).SubItems(2)) + 1
-                            ListBoxTempBOM.Items(j).SubItems(0) = ""
+                            ListBoxTempBOM.Items(i).SubItems(1).Text = CInt(ListBoxTempBOM.Items(i).SubItems(1).Text) + 1
+                            ListBoxTempBOM.Items(j).SubItems(0).Text = ""
                         End If
                     End If
                 Next
@@ -187,18 +221,41 @@ Partial Public Class SW_LateBind
             If i > ListBoxTempBOM.Items.Count - 1 Then Exit For
             ' After RemoveAt the next item moves into slot i, so i is rechecked instead of
             ' advanced. This removes runs of blank entries.
-            Do While ListBoxTempBOM.Items(i).SubItems(0) = ""
+            Do While TypeOf ListBoxTempBOM.Items(i) Is ListViewItem AndAlso ListBoxTempBOM.Items(i).SubItems(0).Text = ""
                 ListBoxTempBOM.Items.RemoveAt(i)
                 If i > ListBoxTempBOM.Items.Count - 1 Then Exit For
             Loop
         Next
     End Sub
 
+    ''' <summary>
+    ''' Adds one results-grid row per item left in the temporary BOM, under the assembly's path.
+    ''' </summary>
     Public Sub BuildFinalBOM(ByRef oForm1 As Form1)
         SetColumns()
+        Dim dtResults As DataTable = oForm1.UserDGV1_BatchResults.DataGridView1.DataSource
+        For Each oItem As Object In oForm1.ListBoxTempBOM.Items
+            If TypeOf oItem Is ListViewItem Then
+                Dim drAdd As DataRow = dtResults.Rows.Add(MasterPath, "Read OK.", Now)
+                For i As Integer = 0 To UBound(ColName)
+                    If ColName(i) <> "" Then drAdd(ColName(i)) = CType(oItem, ListViewItem).SubItems(i).Text
+                Next
+            End If
+        Next
     End Sub
 
+    ''' <summary>
+    ''' Names the results column of each temporary BOM sub-item, as MakeTempBOM fills them. The
+    ''' item name, index 0, is only the key that CompactTempBOM merges on.
+    ''' </summary>
     Private Sub SetColumns()
+        ColName(0) = ""
+        ColName(1) = "Qty"
+        ColName(2) = "Level"
+        ColName(3) = "Part No"
+        ColName(4) = "Revision"
+        ColName(5) = "Description"
+        ColName(6) = "Config"
     End Sub
 
 #End Region
