@@ -225,7 +225,7 @@ Partial Public Class SW_LateBind
 
         ' Extension is appended as given, so it must include its dot, as in "C:\Out\Part1" and
         ' ".step".
-        Return m_swModelDoc.SaveAs4(CurrentPathNewFileName & Extension, swSaveAsVersion_e.swSaveAsCurrentVersion, 3, errors, warnings)
+        Return swModelDoc.SaveAs4(CurrentPathNewFileName & Extension, swSaveAsVersion_e.swSaveAsCurrentVersion, 3, errors, warnings)
     End Function
 
     Public Sub DeleteConfig(ByVal DocObj As Object)

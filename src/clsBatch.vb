@@ -717,6 +717,7 @@ Public Class clsBatch
                     End If
 
                     If Not Form1.tabFileSelection.SelectedTab.Text = "All Open Documents" And Not Form1.tabFileSelection.SelectedTab.Text = "Active Document" Then
+                        If oForm1.radReplace_Text__Replace.Checked Then Save()
                         CloseDocument(dtFiles.Rows(lIndex)("Path and File Name").ToString)
                     End If
 
