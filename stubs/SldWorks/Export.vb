@@ -154,7 +154,7 @@ Partial Public Class ModelDoc
         Using bmp As New Drawing.Bitmap(800, Math.Max(1, CInt(dH * dPx))), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp), fnt As New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 10)
             g.Clear(Drawing.Color.White)
             g.DrawRectangle(Drawing.Pens.Black, 0, 0, bmp.Width - 1, bmp.Height - 1)
-            Dim lines As List(Of String) = {GetTitle() & " (" & oActiveConfiguration.Name & ")"}.Concat(ContentLines(If(s Is Nothing, Nothing, {s.sName}.ToList))).ToList
+            Dim lines As List(Of String) = {GetTitle() & " (" & oActiveConfiguration.Name & ") " & sNamedView}.Concat(ContentLines(If(s Is Nothing, Nothing, {s.sName}.ToList))).ToList
             For i As Integer = 0 To lines.Count - 1
                 g.DrawString(lines(i), fnt, Drawing.Brushes.Black, 10, 10 + 16 * i)
             Next

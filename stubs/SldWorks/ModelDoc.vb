@@ -26,6 +26,7 @@
 '                                                          solid bodies (boxes) the mass properties are
 '                                                          computed from
 '   REF|<document>                                         another external reference
+'   PROPERTY|<name>|<value>                                a custom property (Actions.vb)
 ' A document's dependencies are the documents its views, components and REF lines name.
 ' Save/Save3 write the document back in this format.
 
@@ -94,6 +95,8 @@ Partial Public Class ModelDoc
                     d.oBodies.Add(New Body With {.sName = sField(1), .dX = Num(sField(2)), .dY = Num(sField(3)), .dZ = Num(sField(4)), .dDensity = Num(sField(5)), .dCx = Num(sField(6)), .dCy = Num(sField(7)), .dCz = Num(sField(8)), .bHidden = sField(9) = "1"})
                 Case "REF"
                     d.sRefs.Add(sField(1))
+                Case "PROPERTY"
+                    d.oProperties(sField(1)) = sField(2)
             End Select
         Next
         If d.oConfigurations.Count = 0 Then d.oConfigurations.Add(New Configuration With {.Name = "Default", .oDoc = d})
@@ -135,6 +138,9 @@ Partial Public Class ModelDoc
         Next
         For Each r In sRefs
             l.Add("REF|" & r)
+        Next
+        For Each kv In oProperties
+            l.Add("PROPERTY|" & kv.Key & "|" & kv.Value)
         Next
         File.WriteAllLines(sFile, l)
     End Sub
