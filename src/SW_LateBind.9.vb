@@ -203,10 +203,10 @@ Partial Public Class SW_LateBind
         ' The later entry is blanked and counted into the earlier one. Items sit at the odd
         ' indexes, each after its catalogued full name.
         For i = 1 To ListBoxTempBOM.Items.Count - 1 Step 2
-            If ListBoxTempBOM.Items(i).SubItems(0).ToString <> "" Then
+            If ListBoxTempBOM.Items(i).SubItems(0).Text <> "" Then
                 For j = i + 2 To k Step 2
-                    If ListBoxTempBOM.Items(j).SubItems(0).ToString <> "" Then
-                        If NewParseString(ListBoxTempBOM.Items(i).SubItems(0).ToString, "-", True, 0) = NewParseString(ListBoxTempBOM.Items(j).SubItems(0).ToString, "-", True, 0) Then
+                    If ListBoxTempBOM.Items(j).SubItems(0).Text <> "" Then
+                        If NewParseString(ListBoxTempBOM.Items(i).SubItems(0).Text, "-", True, 0) = NewParseString(ListBoxTempBOM.Items(j).SubItems(0).Text, "-", True, 0) Then
                             ListBoxTempBOM.Items(i).SubItems(1).Text = CInt(ListBoxTempBOM.Items(i).SubItems(1).Text) + 1
                             ListBoxTempBOM.Items(j).SubItems(0).Text = ""
                         End If
