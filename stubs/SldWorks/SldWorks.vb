@@ -1,6 +1,6 @@
 ' SolidWorks stand-in: the application object that CreateObject("SldWorks.Application[.30]") and
 ' the program's GetObject stand-in return. The open documents are those named on the command line of
-' the running stand-in program SLDWORKS (read from /proc/<pid>/cmdline; the first named is the
+' the running stand-in program SLDWORKS (read from /proc/PID/cmdline; the first named is the
 ' active one), plus those opened through OpenDoc6. Other files of the stand-in add members (Partial).
 
 ''' <summary>The SolidWorks application (ProgId "SldWorks.Application").</summary>
@@ -30,7 +30,9 @@ Partial Public Class SldWorks
     Friend ReadOnly Property OpenDocs As List(Of ModelDoc)
         Get
             Dim oProcesses() As Process = Process.GetProcessesByName("SLDWORKS")
-            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Min(Function(p) p.Id))
+            ' With more than one session, the one this program started last is taken, else the oldest.
+            Dim iMe As Integer = Process.GetCurrentProcess.Id
+            Dim iPid As Integer = If(oProcesses.Length = 0, 0, oProcesses.Select(Function(p) p.Id).OrderBy(Function(i) If(ParentId(i) = iMe, -i, i)).First)
             If iPid <> s_iPid Then
                 s_iPid = iPid
                 s_oOpenDocs = New List(Of ModelDoc)
@@ -41,17 +43,29 @@ Partial Public Class SldWorks
                     Dim sCwd As String = If(n > 0, Text.Encoding.UTF8.GetString(buf, 0, n), "/")
                     For Each sArg As String In File.ReadAllText("/proc/" & iPid & "/cmdline").Split(ChrW(0)).Skip(1)
                         Dim sFile As String = Path.Combine(sCwd, sArg)
-                        If sArg <> "" AndAlso File.Exists(sFile) Then
+                        ' A document that is missing or cannot be read is not open.
+                        Try
                             Dim d As ModelDoc = ModelDoc.Load(sFile)
                             d.oApp = Me
                             s_oOpenDocs.Add(d)
-                        End If
+                        Catch ex As Exception
+                        End Try
                     Next
                 End If
             End If
             Return s_oOpenDocs
         End Get
     End Property
+
+    ''' <summary>The parent process id (4th field of /proc/PID/stat), 0 when the process is gone.</summary>
+    Private Shared Function ParentId(ByVal iPid As Integer) As Integer
+        Try
+            Dim sStat As String = File.ReadAllText("/proc/" & iPid & "/stat")
+            Return CInt(sStat.Substring(sStat.LastIndexOf(")"c) + 2).Split(" "c)(1))
+        Catch ex As IOException
+            Return 0
+        End Try
+    End Function
 
     ''' <summary>An open document by full path or by file name.</summary>
     Friend Function FindDoc(ByVal sName As String) As ModelDoc
