@@ -14,13 +14,16 @@ Public Class FormTests
 
     ''' <summary>
     ''' Runs the action and answers its file or folder dialog with its OK (Open) button, the file
-    ''' names typed into Mono's file name box first.
+    ''' names typed into Mono's file name box first. The dialog is left half a second to settle.
     ''' </summary>
     Private Shared Sub Picking(ByVal sFileNames As String, ByVal action As Action)
         Dim tmr As New Timer With {.Interval = 100}
+        Dim iTicks As Integer = 0
         AddHandler tmr.Tick, Sub()
                                  For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
                                      If frm.Modal AndAlso Not TypeOf frm Is BatchPrintSW.Form1 Then
+                                         iTicks += 1
+                                         If iTicks < 5 Then Exit Sub
                                          Dim ctls = AllControls(frm)
                                          Dim cbo = ctls.Where(Function(c) c.GetType Is GetType(ComboBox)).ElementAtOrDefault(1)
                                          If cbo IsNot Nothing Then cbo.Text = sFileNames
@@ -84,6 +87,7 @@ Public Class FormTests
     <Fact>
     Public Sub DroppedPickedAndPastedFilesFillTheList()
         Dim f = MainForm()
+        f.tabFilesSelection_BatchResults.SelectedIndex = 0
         Choose(f.tabFileSelection, "Drag and Drop")
         Dim sFiles = MakeFiles(TempFolder(), "a.SLDPRT", "b.SLDASM", "c.SLDDRW", "d.SLDPRT")
         f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
@@ -101,6 +105,7 @@ Public Class FormTests
     <Fact>
     Public Sub SearchFolderListsItsSolidWorksDocuments()
         Dim f = MainForm()
+        f.tabFilesSelection_BatchResults.SelectedIndex = 0
         Choose(f.tabFileSelection, "Search Folder")
         Dim sFolder As String = TempFolder()
         Dim sFiles = MakeFiles(sFolder, "a.SLDPRT", "b.sldasm", "notes.txt", Path.Combine("sub", "c.SLDDRW"))
@@ -108,6 +113,7 @@ Public Class FormTests
 
         f.chkUseSubFolders.Checked = False
         Picking("", Sub() f.btnSelectFolderSearchFoldersTab.PerformClick())
+        Assert.Equal(sFolder & Path.DirectorySeparatorChar, f.txtSelectFolderSearchFoldersTab.Text)
         Assert.Equal({sFiles(0), sFiles(1)}, GridPaths(f.UserDGV1_SearchFolders.DataGridView1))
 
         f.chkUseSubFolders.Checked = True
@@ -187,5 +193,26 @@ Public Class FormTests
         Assert.Equal({"a.zip"}, Directory.GetFiles(sZipFolder).Select(Function(s) Path.GetFileName(s)))
         Assert.Equal("Exit", f.btnExit.Text)
         Assert.True(f.btnStartBatch.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsWatchingTheExcelFolder()
+        Dim f = ZipForm({}, TempFolder(), True)
+        Choose(f.tabFileSelection, "Load List from Excel Auto")
+        f.txtLoad_List_from_Excel_Auto__Select_Folder.Text = TempFolder()
+        f.txtLoad_List_from_Excel_Auto__Move_Excel_After.Text = TempFolder()
+        f.txtLoad_List_from_Excel_Auto__ReadSheetNumber.Text = "1"
+        f.txtLoad_List_from_Excel_Auto__ReadLookUpColumn.Text = "A"
+        f.txtLoad_List_from_Excel_Auto__ReadStartAtRow.Text = "1"
+
+        Answering(Sub() f.btnStartBatch.PerformClick())
+        Assert.True(f.Timer1.Enabled)
+        Assert.False(f.btnStartBatch.Enabled)
+        f.btnExit.PerformClick()
+
+        Assert.False(f.Timer1.Enabled)
+        Assert.True(f.btnStartBatch.Enabled)
+        Assert.Equal("Exit", f.btnExit.Text)
+        Assert.Equal("Ready", f.ToolStripStatusLabel1.Text)
     End Sub
 End Class
