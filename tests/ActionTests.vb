@@ -216,31 +216,52 @@ Public Class ActionTests
     End Sub
 
     <Fact>
-    Public Sub MistakesGetTheirMessages()
+    Public Sub GenerateAssemblyAddsTheListedPartsToTheActiveAssembly()
         Dim d As String = MakeDocs()
-        Dim sPart As String = Path.Combine(d, "Plate.SLDPRT")
-        Assert.Contains(Run("All Open Documents", "Replace Text", Sub(f)
-                                                                      f.radReplace_Text__Multiple_Pairs.Checked = True
-                                                                      f.txtReplace_Text__Select_Source_ExcelFile.Text = ""
-                                                                  End Sub, sPart), Function(s) s.Contains("Please select Excel file to read source text from (Replace Text tab)!"))
-        Assert.Contains(Run("All Open Documents", "Export Flat Pattern", Sub(f)
-                                                                             f.chkExportFlatPatternDWG.Checked = False
-                                                                             f.chkExportFlatPatternDXF.Checked = False
-                                                                         End Sub, sPart), Function(s) s.Contains("Please select at least one of the two checkboxes for the file type ( DWG, DXF )"))
-        Assert.Contains(Run("All Open Documents", "Save Config. As Files", Sub(f)
-                                                                               f.radSaveConfig_UseFolder.Checked = True
-                                                                               f.txtSaveConfig_UseFolder.Text = Path.Combine(d, "missing")
-                                                                           End Sub, sPart), Function(s) s.Contains("Folder does not exist! Please re-select Save Config. file location."))
-        Assert.Contains(Run("All Open Documents", "Save Config. As Drawings", Sub(f)
-                                                                                  f.radSaveConfigAsDrawings_UseFolder.Checked = True
-                                                                                  f.txtSaveConfigAsDrawings_UseFolder.Text = ""
-                                                                              End Sub, sPart), Function(s) s.Contains("Please select Save Config. As Drawings file location."))
-        Assert.Contains(Run("All Open Documents", "View", Sub(f)
-                                                              For Each chk In {f.chkIso, f.chkFront, f.chkTop, f.chkBottom, f.chkLeft, f.chkRight, f.chkBack}
-                                                                  chk.Checked = False
-                                                              Next
-                                                          End Sub, sPart), Function(s) s.Contains("Please select at least one of the views!"))
-        Assert.Contains(Run("All Open Documents", "Generate Assembly", Sub(f)
-                                                                       End Sub, Path.Combine(d, "Frame.SLDASM")), Function(s) s.Contains("This tool works on the Active Document only!"))
+        Dim sList As String = Path.Combine(d, "parts.xlsx")
+        Dim sRows = {({"Part", "X", "Y", "Z"}), ({Path.Combine(d, "Bolt.SLDPRT"), "0.1", "0", "0.05"}), ({Path.Combine(d, "Nut.SLDPRT"), "0", "0", "0"})}
+        Using wb As New ClosedXML.Excel.XLWorkbook
+            Dim ws = wb.Worksheets.Add("Parts")
+            For i As Integer = 0 To sRows.Length - 1
+                For j As Integer = 0 To 3
+                    ws.Cell(i + 1, j + 1).Value = sRows(i)(j)
+                Next
+            Next
+            wb.SaveAs(sList)
+        End Using
+        Dim texts = Run("Active Document", "Generate Assembly", Sub(f)
+                                                                    f.txtGenerate_Assembly__Select_Source_ExcelFile.Text = sList
+                                                                    f.txtGenerate_Assembly__SheetNumber.Text = "1"
+                                                                    f.txtGenerate_Assembly__StartAtRow.Text = "2"
+                                                                End Sub, Path.Combine(d, "Frame.SLDASM"))
+        Assert.Empty(texts)
+        Assert.Equal({"Bolt.SLDPRT|Part added.", "Nut.SLDPRT|File not found."}, Rows(MainForm, "Path and File Name", "Status"))
+    End Sub
+
+    ''' <summary>One harmless mistake per action that checks its settings, and the message it gets.</summary>
+    <Theory>
+    <InlineData("Replace Text", "Please select Excel file to read source text from (Replace Text tab)!")>
+    <InlineData("Export Flat Pattern", "Please select at least one of the two checkboxes for the file type ( DWG, DXF )")>
+    <InlineData("Save Config. As Files", "Folder does not exist! Please re-select Save Config. file location.")>
+    <InlineData("Save Config. As Drawings", "Please select Save Config. As Drawings file location.")>
+    <InlineData("View", "Please select at least one of the views!")>
+    <InlineData("Generate Assembly", "This tool works on the Active Document only!")>
+    Public Sub MistakeGetsItsMessage(ByVal sAction As String, ByVal sMessage As String)
+        Dim d As String = MakeDocs()
+        Dim texts = Run("All Open Documents", sAction, Sub(f)
+                                                           f.radReplace_Text__Multiple_Pairs.Checked = True
+                                                           f.txtReplace_Text__Select_Source_ExcelFile.Text = ""
+                                                           f.chkExportFlatPatternDWG.Checked = False
+                                                           f.chkExportFlatPatternDXF.Checked = False
+                                                           f.radSaveConfig_UseFolder.Checked = True
+                                                           f.txtSaveConfig_UseFolder.Text = Path.Combine(d, "missing")
+                                                           f.radSaveConfigAsDrawings_UseFolder.Checked = True
+                                                           f.txtSaveConfigAsDrawings_UseFolder.Text = ""
+                                                           For Each chk In {f.chkIso, f.chkFront, f.chkTop, f.chkBottom, f.chkLeft, f.chkRight, f.chkBack}
+                                                               chk.Checked = False
+                                                           Next
+                                                       End Sub, Path.Combine(d, "Plate.SLDPRT"))
+        Assert.Contains(texts, Function(s) s.Contains(sMessage))
+        MainForm.radReplace_Text__1Pair.Checked = True
     End Sub
 End Class
