@@ -289,11 +289,6 @@ Partial Public Class ModelDoc
         Return True
     End Function
 
-    ''' <summary>Closes this document in its application.</summary>
-    Public Sub CloseDoc()
-        oApp.CloseDoc(sPath)
-    End Sub
-
     ''' <summary>Saves under a new name; the extension names the format (see Export.vb). Returns 0 on success, else an error code.</summary>
     Public Function SaveAs3(ByVal NewName As String, ByVal SaveAsVersion As Integer, ByVal Options As Integer) As Integer
         Dim nErrors As Integer
