@@ -36,19 +36,13 @@ Public Class ActionTests
     ''' </summary>
     Private Shared Function Run(ByVal sSource As String, ByVal sAction As String, ByVal setup As Action(Of BatchPrintSW.Form1), ParamArray sDocs() As String) As List(Of String)
         Dim f = MainForm()
-        Dim p = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"),
-                              If(sSource = "Drag and Drop", "", String.Join(" ", sDocs.Select(Function(s) """" & s & """"))))
+        Dim p = StartSW(If(sSource = "Drag and Drop", {}, sDocs))
         Try
-            For i As Integer = 1 To 50
-                If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = p.Id) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            FormTests.Choose(f.tabFileSelection, sSource)
-            FormTests.Choose(f.tabAction, sAction)
+            Choose(f.tabFileSelection, sSource)
+            Choose(f.tabAction, sAction)
             If sSource = "Drag and Drop" Then
                 f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
-                Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, sDocs), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
-                GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.UserDGV_DragDrop.DataGridView1, {e})
+                Drop(f.UserDGV_DragDrop.DataGridView1, sDocs)
             End If
             f.radAllSheets.Checked = True
             f.chkForceRebuild.Checked = False

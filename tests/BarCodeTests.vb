@@ -5,7 +5,7 @@ Public Class BarCodeTests
     <Fact>
     Public Sub CopyToClipboard_ShowsAndCopiesTheBarCode_LettersForEan13GiveTheError()
         Dim f = MainForm()
-        FormTests.Choose(f.tabFilesSelection_BatchResults, "Bar Codes")
+        Choose(f.tabFilesSelection_BatchResults, "Bar Codes")
         Dim sShown As New List(Of String), sCopied As New List(Of String)
         For Each p In {Tuple.Create("QR_CODE", "hello"), Tuple.Create("CODE_128", "A-42")}
             f.cboBarCodes_Type.SelectedItem = p.Item1

@@ -5,10 +5,6 @@ Imports ClosedXML.Excel
 ''' </summary>
 Public Class ExcelTests
 
-    Private Shared Function Page(ByVal tab As TabControl, ByVal sCaption As String) As TabPage
-        Return tab.TabPages.Cast(Of TabPage).First(Function(p) p.Text = sCaption)
-    End Function
-
     ''' <summary>Writes the names into column B of sheet 1 from row 2, and returns the workbook's path.</summary>
     Private Shared Function MakeList(ByVal sFolder As String, ByVal sFileName As String, ByVal ParamArray sNames() As String) As String
         Dim sPath As String = Path.Combine(sFolder, sFileName)
@@ -25,8 +21,8 @@ Public Class ExcelTests
     ''' <summary>Load List from Excel with names joined to a folder, Zip, duplicates left out.</summary>
     Private Shared Function LoadListForm(ByVal sSheetNumber As String) As BatchPrintSW.Form1
         Dim f = MainForm()
-        f.tabFileSelection.SelectedTab = Page(f.tabFileSelection, "Load List from Excel")
-        f.tabAction.SelectedTab = Page(f.tabAction, "Zip")
+        Choose(f.tabFileSelection, "Load List from Excel")
+        Choose(f.tabAction, "Zip")
         f.txtReadSheetNumber.Text = sSheetNumber
         f.txtReadLookUpColumn.Text = "B"
         f.txtReadStartAtRow.Text = "2"
@@ -79,8 +75,8 @@ Public Class ExcelTests
         File.WriteAllText(sDoc, "part c")
 
         Dim f = MainForm()
-        f.tabFileSelection.SelectedTab = Page(f.tabFileSelection, "Load List from Excel Auto")
-        f.tabAction.SelectedTab = Page(f.tabAction, "Zip")
+        Choose(f.tabFileSelection, "Load List from Excel Auto")
+        Choose(f.tabAction, "Zip")
         f.txtLoad_List_from_Excel_Auto__Select_Folder.Text = sWatched
         f.txtLoad_List_from_Excel_Auto__Move_Excel_After.Text = sMoveTo
         f.txtLoad_List_from_Excel_Auto__ReadSheetNumber.Text = "1"

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Ionic.Zip
 
 ''' <summary>
@@ -6,11 +5,6 @@ Imports Ionic.Zip
 ''' Form1 and btnStartBatch as a user runs them.
 ''' </summary>
 Public Class FormTests
-
-    ''' <summary>Selects the tab page with this caption.</summary>
-    Friend Shared Sub Choose(ByVal tc As TabControl, ByVal sCaption As String)
-        tc.SelectedTab = tc.TabPages.Cast(Of TabPage).First(Function(p) p.Text = sCaption)
-    End Sub
 
     ''' <summary>
     ''' Runs the action and answers its file or folder dialog with its OK (Open) button, the file
@@ -79,11 +73,6 @@ Public Class FormTests
         Return f
     End Function
 
-    Private Shared Function Statuses(ByVal f As BatchPrintSW.Form1) As List(Of String)
-        Return f.UserDGV1_BatchResults.DataGridView1.Rows.Cast(Of DataGridViewRow).
-            Select(Function(r) CStr(r.Cells("Status").Value)).ToList
-    End Function
-
     <Fact>
     Public Sub DroppedPickedAndPastedFilesFillTheList()
         Dim f = MainForm()
@@ -93,8 +82,7 @@ Public Class FormTests
         f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
 
         ' A drop lands on the grid that fills the control.
-        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {sFiles(0), sFiles(1)}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.UserDGV_DragDrop.DataGridView1, {e})
+        Drop(f.UserDGV_DragDrop.DataGridView1, {sFiles(0), sFiles(1)})
         Picking("""" & sFiles(2) & """", Sub() f.btnSelectFiles.PerformClick())
         Clipboard.SetText(sFiles(3) & vbLf)
         f.btnPaste.PerformClick()

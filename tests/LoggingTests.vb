@@ -12,15 +12,11 @@ Public Class LoggingTests
         ' An assembly under a part's name: SolidWorks refuses the mismatched type.
         Dim sDoc As String = Path.Combine(TempFolder(), "Frame.SLDPRT")
         File.WriteAllText(sDoc, "SWDOC|ASSEMBLY")
-        Dim p = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"))
+        Dim p = StartSW()
         Try
-            For i As Integer = 1 To 50
-                If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = p.Id) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
             Dim f = MainForm()
-            FormTests.Choose(f.tabFileSelection, "Drag and Drop")
-            FormTests.Choose(f.tabAction, "Convert")
+            Choose(f.tabFileSelection, "Drag and Drop")
+            Choose(f.tabAction, "Convert")
             f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
             f.UserDGV_DragDrop.DataGridView1.Rows.Add(sDoc)
             f.chkSaveToSTEP.Checked = True

@@ -18,8 +18,8 @@ Public Class PrintTests
     ''' <summary>Print tab, Drag and Drop source with the files, the printer and A4 chosen.</summary>
     Private Shared Function PrintForm(ByVal sFiles() As String, ByVal sSheets As String, ByVal bSpooler As Boolean) As BatchPrintSW.Form1
         Dim f = MainForm()
-        FormTests.Choose(f.tabFileSelection, "Drag and Drop")
-        FormTests.Choose(f.tabAction, "Print")
+        Choose(f.tabFileSelection, "Drag and Drop")
+        Choose(f.tabAction, "Print")
         f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
         For Each s In sFiles
             f.UserDGV_DragDrop.DataGridView1.Rows.Add(s)
@@ -38,11 +38,7 @@ Public Class PrintTests
     Private Shared Function Printing(ByVal f As BatchPrintSW.Form1, ByVal iJobs As Integer, ByRef sJobs As List(Of String)) As List(Of String)
         Directory.CreateDirectory(PRINTER_OUTPUT)
         Dim sBefore = Directory.GetFiles(PRINTER_OUTPUT)
-        Dim oSW As Process = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"))
-        For i As Integer = 1 To 50
-            If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = oSW.Id) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        Dim oSW As Process = StartSW()
         Dim texts As List(Of String)
         Try
             texts = Answering(Sub() f.btnStartBatch.PerformClick())
@@ -61,11 +57,6 @@ Public Class PrintTests
         Next
         sJobs = sNew.Select(Function(s) File.ReadAllText(s)).ToList
         Return texts
-    End Function
-
-    Private Shared Function Statuses(ByVal f As BatchPrintSW.Form1) As List(Of String)
-        Return f.UserDGV1_BatchResults.DataGridView1.Rows.Cast(Of DataGridViewRow).
-            Select(Function(r) CStr(r.Cells("Status").Value)).ToList
     End Function
 
     <Fact>

@@ -16,21 +16,11 @@ Public Class SolidWorksTests
         Return d
     End Function
 
-    ''' <summary>Starts the stand-in SLDWORKS beside the tests with these documents open, the first active.</summary>
-    Private Shared Function StartSW(ParamArray sDocs() As String) As Process
-        Dim p = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"), String.Join(" ", sDocs.Select(Function(s) """" & s & """")))
-        For i As Integer = 1 To 50
-            If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = p.Id) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Return p
-    End Function
-
     ''' <summary>The form on this source with the Convert action and only the given format boxes ticked, beside the source.</summary>
     Private Shared Function ConvertForm(ByVal sSource As String, ParamArray boxes() As CheckBox) As BatchPrintSW.Form1
         Dim f = MainForm()
-        FormTests.Choose(f.tabFileSelection, sSource)
-        FormTests.Choose(f.tabAction, "Convert")
+        Choose(f.tabFileSelection, sSource)
+        Choose(f.tabAction, "Convert")
         For Each chk In {f.chkSaveToCATIA, f.chkExport_ToDWG, f.chkExport_ToDWG_Scale1To1, f.chkSaveToDXF, f.chkSaveToeDrawings, f.chkSaveToIGES, f.chkSaveToJPG,
                          f.chkConvert_ToPDF, f.chkConvert_SaveSheetsToIndividualPDF, f.chkConvert_Enable_3D_PDF, f.chkSaveToSTEP, f.chkSaveToSTL, f.chkSaveToTIF}
             chk.Checked = False

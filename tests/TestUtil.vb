@@ -55,4 +55,30 @@ Public Module TestUtil
         Directory.CreateDirectory(s)
         Return s
     End Function
+    ''' <summary>Selects the tab page with this caption.</summary>
+    Public Sub Choose(ByVal tc As TabControl, ByVal sCaption As String)
+        tc.SelectedTab = tc.TabPages.Cast(Of TabPage).First(Function(p) p.Text = sCaption)
+    End Sub
+
+    ''' <summary>Drops the files on the grid, as the mouse does.</summary>
+    Public Sub Drop(ByVal dgv As DataGridView, ByVal sFiles() As String)
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, sFiles), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {e})
+    End Sub
+
+    ''' <summary>The Status column of the results grid.</summary>
+    Public Function Statuses(ByVal f As BatchPrintSW.Form1) As List(Of String)
+        Return f.UserDGV1_BatchResults.DataGridView1.Rows.Cast(Of DataGridViewRow).
+            Select(Function(r) CStr(r.Cells("Status").Value)).ToList
+    End Function
+
+    ''' <summary>Starts the stand-in SLDWORKS beside the tests with these documents open, the first active.</summary>
+    Public Function StartSW(ParamArray sDocs() As String) As Process
+        Dim p = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SLDWORKS"), String.Join(" ", sDocs.Select(Function(s) """" & s & """")))
+        For i As Integer = 1 To 50
+            If Process.GetProcessesByName("SLDWORKS").Any(Function(x) x.Id = p.Id) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return p
+    End Function
 End Module

@@ -21,8 +21,8 @@ Public Class TrialTests
         Dim sFile As String = Path.Combine(TempFolder(), "a.SLDPRT")
         File.WriteAllText(sFile, "a")
         Dim f = MainForm()
-        FormTests.Choose(f.tabFileSelection, "Drag and Drop")
-        FormTests.Choose(f.tabAction, "Zip")
+        Choose(f.tabFileSelection, "Drag and Drop")
+        Choose(f.tabAction, "Zip")
         f.UserDGV_DragDrop.DataGridView1.Rows.Clear()
         f.UserDGV_DragDrop.DataGridView1.Rows.Add(sFile)
         f.radZipFilesIndividually.Checked = True
