@@ -50,8 +50,8 @@ Public Class ClsSQLServer
     ''' elsewhere in this class an empty string is sent as an empty string, not as NULL.
     ''' AddWithValue infers the SQL type from the .NET type of each value.
     ''' </summary>
-    Private Shared Function CreateParameterizedAdapter(sql As String, myConnection As SqlConnection, ByVal ParamArray parameters As KeyValuePair(Of String, Object)()) As SqlDataAdapter
-        Dim selectCommand As New SqlCommand(sql, myConnection)
+    Private Shared Function CreateParameterizedAdapter(sql As String, myConnection As SqlConnection, transaction As SqlTransaction, ByVal ParamArray parameters As KeyValuePair(Of String, Object)()) As SqlDataAdapter
+        Dim selectCommand As New SqlCommand(sql, myConnection, transaction)
         For Each objParam As KeyValuePair(Of String, Object) In parameters
             selectCommand.Parameters.AddWithValue("@" + objParam.Key, objParam.Value)
         Next
@@ -394,8 +394,8 @@ Public Class ClsSQLServer
     Public Function GetDataTable_SP(sQuery As String, ByRef sResultMessage As String) As DataTable
         Dim dt_Result As New DataTable
         sResultMessage = ""
+        Dim myConnection As New SqlConnection(_sConnectionString)
         Try
-            Dim myConnection As New SqlConnection(_sConnectionString)
 
             Using myCommand As SqlCommand = myConnection.CreateCommand()
                 myCommand.CommandText = sQuery
@@ -411,6 +411,8 @@ Public Class ClsSQLServer
             sResultMessage = ex.Message
             Logging.LogInfo(ex, sQuery)
             Return Nothing
+        Finally
+            myConnection.Close()
         End Try
 
         Return dt_Result
@@ -605,8 +607,8 @@ Public Class ClsSQLServer
             Next
 
             'LastID
-            sSQL = "SELECT last_insert_rowid()"
-            Using myCommand As New SqlCommand(sSQL, myConnection)
+            sSQL = "SELECT ISNULL(@@IDENTITY, 0)"
+            Using myCommand As New SqlCommand(sSQL, myConnection, transaction)
                 myCommand.CommandType = CommandType.Text
                 iLastID = CInt(myCommand.ExecuteScalar())
             End Using
@@ -898,7 +900,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " & _
                 " WHERE " & _
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection, _
+                da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -926,7 +928,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
                 ' dAfter is the source stock read before the issue; it is later written as
                 ' BeforeQty of tbPartTranIssue.
-                da = CreateParameterizedAdapter(sql, myConnection, _
+                da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -949,7 +951,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
                 ' A move reads both ends before changing anything: dBefore at the destination
                 ' (...AddReceipt), dAfter at the source (...AddIssue).
-                da = CreateParameterizedAdapter(sql, myConnection, _
+                da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -968,7 +970,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " & _
                 " WHERE " & _
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection, _
+                da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -1024,9 +1026,10 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If dBefore = 0 Then
-                    ' The INSERT runs when dBefore is 0, the UPDATE otherwise; e.g. 0 plus 12
-                    ' received inserts 12, while 30 plus 12 updates to 42.
+                If ds1.Tables(0).Rows.Count = 0 Then
+                    ' The INSERT runs when the location has no row for the part, the UPDATE
+                    ' otherwise, also on a row holding 0; e.g. no row plus 12 received inserts 12,
+                    ' while 30 plus 12 updates to 42.
                     sql = " INSERT INTO " & _
                           " tbPartLocation " & _
                           " ( " & _
@@ -1042,6 +1045,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1069,6 +1073,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1132,6 +1137,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -1152,8 +1158,12 @@ Public Class ClsSQLServer
             ElseIf iTransactionType = 2 Or iTransactionType = 3 Then 'Issue      3 Modify
 
                 ' Exactly nothing left deletes the row, e.g. 10 - 10; otherwise the difference is
-                ' stored, e.g. 10 - 4 leaves 6. A result below zero, e.g. 10 - 12 = -2, also takes
-                ' the UPDATE branch and is stored as it is.
+                ' stored, e.g. 10 - 4 leaves 6. More than the stock, e.g. 12 out of 10, or a
+                ' location without a row for the part is refused and rolls back.
+                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                    sResultMessage = "Error AddPartTransaction, not enough stock!"
+                    Throw New Exception("Error AddPartTransaction, not enough stock!")
+                End If
                 If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
@@ -1262,6 +1272,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -1314,7 +1325,11 @@ Public Class ClsSQLServer
                 command.CommandText = sql
                 iResult = command.ExecuteNonQuery()
 
-                ' The source side of a move follows the same delete-or-update rule as an issue.
+                ' The source side of a move follows the same rules as an issue.
+                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                    sResultMessage = "Error AddPartTransaction, not enough stock!"
+                    Throw New Exception("Error AddPartTransaction, not enough stock!")
+                End If
                 If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
@@ -1332,6 +1347,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1365,6 +1381,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1381,8 +1398,8 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If dBefore = 0 Then
-                    ' The destination side follows the receipt rule, using dBefore as read at the
+                If ds1.Tables(0).Rows.Count = 0 Then
+                    ' The destination side follows the receipt rule, using the row read at the
                     ' start.
                     sql = " INSERT INTO " & _
                           " tbPartLocation " & _
@@ -1399,6 +1416,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1426,6 +1444,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -1489,6 +1508,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -1547,6 +1567,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -1624,8 +1645,8 @@ Public Class ClsSQLServer
             Next
 
             'LastID
-            sSQL = "SELECT last_insert_rowid()"
-            Using myCommand As New SqlCommand(sSQL, myConnection)
+            sSQL = "SELECT ISNULL(@@IDENTITY, 0)"
+            Using myCommand As New SqlCommand(sSQL, myConnection, transaction)
                 myCommand.CommandType = CommandType.Text
                 Dim iLastId As Integer = CInt(myCommand.ExecuteScalar())
             End Using
@@ -2001,6 +2022,7 @@ Public Class ClsSQLServer
             "  tbPartAllocation "
 
             da = New SqlDataAdapter(sql, myConnection)
+            da.SelectCommand.Transaction = transaction
             da.Fill(ds2)
             Dim iPickListNo As Integer
             If ds2.Tables(0).Rows.Count = 1 Then
@@ -2128,6 +2150,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("LineNo", row("LineNo").ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("PartNo", row("PartNo").ToString()))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
@@ -2153,7 +2176,7 @@ Public Class ClsSQLServer
 
                 ' Stock rows come back in ascending Qty, the order in which the loop at 1943 takes
                 ' them.
-                da = CreateParameterizedAdapter(sql, myConnection, _
+                da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("PartNo", row("PartNo").ToString()))
                 da.Fill(ds10)
                 ' A part with no stock rows gets nothing allocated; the cancellation above still
@@ -2173,7 +2196,7 @@ Public Class ClsSQLServer
                             " WHERE " & _
                                   " PartNo = @PartNo AND QtyCanceled IS NULL "
 
-                    da = CreateParameterizedAdapter(sql, myConnection, _
+                    da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                         New KeyValuePair(Of String, Object)("PartNo", row("PartNo").ToString()))
                     da.Fill(ds20)
                     ' Every open allocation of the part counts here, whatever order it belongs to.
@@ -2181,7 +2204,7 @@ Public Class ClsSQLServer
                         'Substract these parts from the total location qty
                         For Each row2 As DataRow In ds20.Tables(0).Rows
                             Dim ds30() As DataRow
-                            ds30 = ds10.Tables(0).Select(" LocationId =" + row2("LocationId").ToString() + " AND WarehouseName =" + row2("WarehouseName").ToString())
+                            ds30 = ds10.Tables(0).Select(" LocationId ='" + row2("LocationId").ToString().Replace("'", "''") + "' AND WarehouseName ='" + row2("WarehouseName").ToString().Replace("'", "''") + "'")
                             ' An allocation at a location with no stock row matches nothing and is
                             ' ignored; two matches throw.
                             If ds30.Length = 1 Then
@@ -2252,6 +2275,7 @@ Public Class ClsSQLServer
                         parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                         parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                         da = New SqlDataAdapter(command)
+                        da.SelectCommand.Parameters.Clear()
 
                         For Each objectParam As KeyValuePair(Of String, Object) In parameters
                             If objectParam.Value.ToString().Length = 0 Then
@@ -2356,7 +2380,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " &
                 " WHERE " &
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection,
+                da = CreateParameterizedAdapter(sql, myConnection, transaction,
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -2379,7 +2403,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " &
                 " WHERE " &
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection,
+                da = CreateParameterizedAdapter(sql, myConnection, transaction,
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -2400,7 +2424,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " &
                 " WHERE " &
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection,
+                da = CreateParameterizedAdapter(sql, myConnection, transaction,
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -2419,7 +2443,7 @@ Public Class ClsSQLServer
                 "  tbPartLocation " &
                 " WHERE " &
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                da = CreateParameterizedAdapter(sql, myConnection,
+                da = CreateParameterizedAdapter(sql, myConnection, transaction,
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
@@ -2474,7 +2498,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If dBefore = 0 Then
+                If ds1.Tables(0).Rows.Count = 0 Then
                     sql = " INSERT INTO " &
                           " tbPartLocation " &
                           " ( " &
@@ -2490,6 +2514,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2517,6 +2542,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2576,6 +2602,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -2594,6 +2621,10 @@ Public Class ClsSQLServer
 
             ElseIf iTransactionType = 2 Or iTransactionType = 3 Then 'Issue      3 Modify
 
+                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                    sResultMessage = "Error AddPartTransaction, not enough stock!"
+                    Throw New Exception("Error AddPartTransaction, not enough stock!")
+                End If
                 If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
@@ -2702,6 +2733,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -2752,6 +2784,10 @@ Public Class ClsSQLServer
                 command.CommandText = sql
                 iResult = command.ExecuteNonQuery()
 
+                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                    sResultMessage = "Error AddPartTransaction, not enough stock!"
+                    Throw New Exception("Error AddPartTransaction, not enough stock!")
+                End If
                 If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
@@ -2769,6 +2805,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2802,6 +2839,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2818,7 +2856,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If dBefore = 0 Then
+                If ds1.Tables(0).Rows.Count = 0 Then
                     sql = " INSERT INTO " &
                           " tbPartLocation " &
                           " ( " &
@@ -2834,6 +2872,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2861,6 +2900,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
                     da = New SqlDataAdapter(command)
+                    da.SelectCommand.Parameters.Clear()
 
                     For Each objectParam As KeyValuePair(Of String, Object) In parameters
                         If objectParam.Value.ToString().Length = 0 Then
@@ -2923,6 +2963,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
@@ -2981,6 +3022,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 da = New SqlDataAdapter(command)
+                da.SelectCommand.Parameters.Clear()
 
                 For Each objectParam As KeyValuePair(Of String, Object) In parameters
                     If objectParam.Value.ToString().Length = 0 Then
