@@ -318,10 +318,9 @@ Do_NotCheck:
                     Exit Sub
                 End If
 
-                ' CInt rounds before the range test. "0.6" becomes 1 and passes, and "1000.5"
-                ' becomes 1000 under banker's rounding and passes. dScale below still takes the
-                ' unrounded CDbl value.
-                If CInt(txtScale.Text) < 1 Or CInt(txtScale.Text) > 1000 Then
+                ' The range test reads the same CDbl value that dScale below takes, so "0.6" and
+                ' "1000.5" are refused.
+                If CDbl(txtScale.Text) < 1 Or CDbl(txtScale.Text) > 1000 Then
                     txtScale.Focus()
                     MsgBox("Please enter print scale factor from 1 to 1000")
                     Exit Sub
@@ -339,6 +338,11 @@ Do_NotCheck:
 
             ' An empty copies box counts as one copy.
             If Len(txtNumberCopies.Text) < 1 Then txtNumberCopies.Text = "1"
+            If Not IsNumeric(txtNumberCopies.Text) Then
+                txtNumberCopies.Focus()
+                MsgBox("Please enter a numeric value for the number of copies.")
+                Exit Sub
+            End If
             m_cBatch.iNumberCopies = CInt(txtNumberCopies.Text)
 
             m_cBatch.bUseSizeSavedInDoc = chkUseSizeSavedInDoc.Checked

@@ -58,7 +58,7 @@ Public Class Logging
                             New String() {"support@company.example"}, _
                             Nothing, _
                             "Exception !", _
-                            FormatErrorMessageForEmail(ex, "", LogType.Exception, -1))
+                            FormatErrorMessageForEmail(ex, sCustomMessage, LogType.Exception, -1))
         End If
         If GetEnableLoggingToFile() Then
             LogToFile(ex, sCustomMessage, LogType.Exception, 0)

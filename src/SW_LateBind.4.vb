@@ -186,7 +186,7 @@ Partial Public Class SW_LateBind
                 sCheckValues = sCheckValues + vbCrLf + "IGES Export Solid And Surface = " &
                                 m_swApp.GetUserPreferenceToggle(swConst.swUserPreferenceToggle_e.swIGESExportSolidAndSurface)
                 sCheckValues = sCheckValues + vbCrLf + "IGES High Trim Curve Accuracy = " &
-                                m_swApp.GetUserPreferenceIntegerValue(swConst.swUserPreferenceToggle_e.swIGESHighTrimCurveAccuracy)
+                                m_swApp.GetUserPreferenceToggle(swConst.swUserPreferenceToggle_e.swIGESHighTrimCurveAccuracy)
 
                 sCheckValues += vbCrLf + vbCrLf + "Use SolidWorks to change these settings."
 

@@ -63,7 +63,7 @@ Partial Public Class SW_LateBind
                         ' afterwards.
                         Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(i1))
                         vTempArray = swDoc.GetCurrentSheet()
-                        v_sheetName(i1) = vTempArray
+                        v_sheetName(i1) = vTempArray.GetName()
                     Next
 
                     ' Export all sheets

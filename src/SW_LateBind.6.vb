@@ -52,7 +52,7 @@ Partial Public Class SW_LateBind
 
 #Region "Toggle 'DXF/DWG Scale'"
     Public Sub SetUserPreferenceToggle(bValue As Boolean)
-        m_swApp.SetUserPreferenceToggle(swConst.swUserPreferenceIntegerValue_e.swDxfOutputNoScale, bValue)
+        m_swApp.SetUserPreferenceIntegerValue(swConst.swUserPreferenceIntegerValue_e.swDxfOutputNoScale, If(bValue, 1, 0))
     End Sub
 #End Region
 
@@ -190,7 +190,7 @@ Partial Public Class SW_LateBind
         sOpenDocs = GetAllOpenDocumentFullNames("")
         For Each sDocs In sOpenDocs
             If bSaveDocument = True Then
-                m_swModelDoc.Save3(swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, lError, lWarning)
+                m_swApp.ActivateDoc2(sDocs, False, lError).Save3(swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, lError, lWarning)
             End If
             Try
                 ' A close that fails twice is logged, and the loop goes on to the next document.

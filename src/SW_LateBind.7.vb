@@ -135,14 +135,17 @@ Partial Public Class SW_LateBind
                 swSheetNames = .GetSheetNames
                 ' First sheet = Sheet1 by default
                 .ActivateSheet(swSheetNames(0))
-                SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, ".dwg")
+                If bDWG Then SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, ".dwg")
+                If bDXF Then SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, ".dxf")
                 If UBound(swSheetNames) > 0 Then
                     ' Activate the second sheet 
                     .ActivateSheet(swSheetNames(1))
-                    SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, " 2.dwg")
+                    If bDWG Then SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, " 2.dwg")
+                    If bDXF Then SaveAs(m_swModelDoc, sNewPathAndFileNameNoEXT, " 2.dxf")
                 End If
             End With
         End If
+        Return True
     End Function
 
     Public Function ExportFlatPatternViewOLD(ByRef oForm1 As Form1, sNewPathAndFileNameNoEXT As String, bDWG As Boolean, bDXF As Boolean, ByRef chkConfigNameSufix As Boolean, chkAddSheetmetalThicknessSufix As Boolean, chkRemoveBendLines As Boolean) As Boolean
@@ -314,13 +317,12 @@ Partial Public Class SW_LateBind
         Dim warnings As Integer
         Dim sConfigName As String = ""
         Dim sErrorMessage As String = ""
+        Dim OpenDrawingStatus As Object = Nothing
         Try
             Dim bBoolStatus As Boolean
             Dim swView As Object
             Dim aConfigArray As Object
             Dim lCount As Integer
-
-            Dim OpenDrawingStatus As Object
 
             ' Document types:
             '
@@ -358,7 +360,7 @@ Partial Public Class SW_LateBind
                             ' Every view after the sheet view is pointed at the current
                             ' configuration. The same open drawing is then saved once per
                             ' configuration under a new name.
-                            swView.ReferencedConfiguration = sConfigName
+                            swView.ReferencedConfiguration = aConfigArray(lCount)
                             swView = swView.GetNextView
                         End While
 
@@ -389,6 +391,7 @@ Partial Public Class SW_LateBind
             End If
         Catch ex As Exception
             clsLogToFile.WriteToErrorLog(clsLogToFile.Title.Exception, ex.Message, "")
+            If OpenDrawingStatus IsNot Nothing Then CloseDocument(Path.ChangeExtension(sPathAndFileName, ".SLDDRW"))
             Return ex.Message
         End Try
 

@@ -352,7 +352,7 @@ Partial Public Class SW_LateBind
             Try
                 If File.Exists(drPart(0).ToString) Then
                     Dim swPart As Object = m_swApp.OpenDoc4(drPart(0).ToString, 1, 0, "", nErrors)
-                    If nErrors > 0 Then
+                    If nErrors = 0 Then
                         m_swModelDoc.AddComponent(drPart(0).ToString, CDbl(drPart(1)), CDbl(drPart(2)), CDbl(drPart(3)))
                         dtResults.Rows.Add(drPart(0).ToString, "Part added.", Now, "", "")
                         CloseDocument(drPart(0).ToString)
@@ -423,7 +423,7 @@ Partial Public Class SW_LateBind
                     Exit Do
                 End If
             Loop
-            If nSeconds < nMaxSeconds Then
+            If IsProcessRunning("SLDWORKS") = 0 Then
                 Return True
             End If
             Return False

@@ -1034,7 +1034,8 @@ Public Class clsBatch
                     ' The drawing is looked for beside the part under the same base name, so
                     ' C:\Parts\Bracket.SLDPRT needs C:\Parts\Bracket.SLDDRW. This check runs after
                     ' the part was opened, and its status replaces any earlier one. Such a part
-                    ' skips the whole block below, including the close step.
+                    ' skips the whole block below; a part this batch opened is closed here.
+                    If CStr(dtFiles.Rows(lIndex)("Status")) = "Opening..." And Not Form1.tabFileSelection.SelectedTab.Text = "All Open Documents" Then CloseDocument(dtFiles.Rows(lIndex)("Path and File Name").ToString)
                     dtFiles.Rows(lIndex)("Status") = "SLDDRW file not found."
                 End If
 
@@ -1606,6 +1607,7 @@ Public Class clsBatch
         Dim bIsSuccessful As Boolean
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
+            bIsSuccessful = False
 
             If m_oForm1.btnExit.Text = "Exit" Then Exit For
 
@@ -1727,6 +1729,7 @@ Public Class clsBatch
 
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
+            bIsSuccessful = False
 
             If m_oForm1.btnExit.Text = "Exit" Then Exit For
 

@@ -36,7 +36,7 @@ Public Class EMail
         Catch ex As Exception
             ' The failure is written to file only, never emailed, so a failing mail server
             ' cannot set off further send attempts.
-            Logging.LogToFile(ex, "SendEmail error. " & mailTo(0) & ", " & subject)
+            Logging.LogToFile(ex, "SendEmail error. " & If(mailTo Is Nothing OrElse mailTo.Length = 0, "", mailTo(0)) & ", " & subject)
             iRetVal = 0
         End Try
 

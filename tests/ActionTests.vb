@@ -80,6 +80,23 @@ Public Class ActionTests
     End Sub
 
     <Fact>
+    Public Sub ReplaceTextFromAWorkbookNotOpenGivesTheWindowBack()
+        Dim d As String = MakeDocs()
+        Dim texts = Run("Drag and Drop", "Replace Text", Sub(f)
+                                                            f.radReplace_Text__Multiple_Pairs.Checked = True
+                                                            f.txtReplace_Text__Select_Source_ExcelFile.Text = Path.Combine(d, "pairs.xlsx")
+                                                            f.txtReplace_Text__SheetNumber.Text = "1"
+                                                            f.txtReplace_Text__FindTextColumn.Text = "A"
+                                                            f.txtReplace_Text__ReplaceTextColumn.Text = "B"
+                                                            f.txtReplace_Text__StartAtRow.Text = "1"
+                                                        End Sub, Path.Combine(d, "Plate.SLDDRW"))
+        Assert.Contains(texts, Function(s) s.Contains("Excel file not found!"))
+        Assert.True(MainForm.btnStartBatch.Enabled)
+        Assert.Equal("Exit", MainForm.btnExit.Text)
+        MainForm.radReplace_Text__1Pair.Checked = True
+    End Sub
+
+    <Fact>
     Public Sub ExportFlatPatternWritesDwgAndDxfPerConfigurationIntoTheFolder()
         Dim d As String = MakeDocs()
         Dim sOut As String = TempFolder() & "/"
@@ -98,6 +115,20 @@ Public Class ActionTests
         Assert.Contains("BEND Edge-Flange1", sDwg)
         Assert.StartsWith("DXF flat pattern", File.ReadAllText(sOut & "Plate - Short - 2mm.dxf"))
         Assert.Equal(4, Directory.GetFiles(sOut).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ExportFlatPatternOfADrawingWritesOnlyTheChosenFormat()
+        Dim d As String = MakeDocs()
+        Dim sOut As String = TempFolder() & "/"
+        Run("All Open Documents", "Export Flat Pattern", Sub(f)
+                                                             f.chkExportFlatPatternDWG.Checked = False
+                                                             f.chkExportFlatPatternDXF.Checked = True
+                                                             f.radExportFlatPatternUseFolder.Checked = True
+                                                             f.txtExportFlatPatternUseFolder.Text = sOut
+                                                         End Sub, Path.Combine(d, "Plate.SLDDRW"))
+        Assert.Equal({"Plate 2.dxf", "Plate.dxf"}, Directory.GetFiles(sOut).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Contains("SHEET Sheet2 ", File.ReadAllText(sOut & "Plate 2.dxf"))
     End Sub
 
     <Fact>
@@ -183,6 +214,12 @@ Public Class ActionTests
                      Rows(MainForm, "Path and File Name", "Status", "1", "2", "3"))
     End Sub
 
+    ''' <summary>Each file's status in the batch's own list (clsBatch.dtFiles).</summary>
+    Private Shared Function FileStatuses(ByVal f As BatchPrintSW.Form1) As List(Of String)
+        Dim oBatch = GetType(BatchPrintSW.Form1).GetField("m_cBatch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Return CType(oBatch.dtFiles, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Status"))).ToList
+    End Function
+
     <Fact>
     Public Sub BomListsEveryConfiguration()
         Dim d As String = MakeDocs()
@@ -195,9 +232,10 @@ Public Class ActionTests
     <Fact>
     Public Sub VisibilityMakesAllComponentsVisibleAndSaves()
         Dim d As String = MakeDocs()
-        Run("Drag and Drop", "Visibility", Sub(f) f.radVisibility_MakeAllComponentsVisible.Checked = True, Path.Combine(d, "Frame.SLDASM"))
-        Assert.Equal({"  Plate-1 <Long>|Visible", "  Bolt-1 <Default>|Visible", "  Bolt-2 <Default>|Visible", "  Sub-1 <Default>|Visible", "    Sub-1/Bolt-3 <Default>|Visible"},
+        Run("Drag and Drop", "Visibility", Sub(f) f.radVisibility_MakeAllComponentsVisible.Checked = True, Path.Combine(d, "Frame.SLDASM"), Path.Combine(d, "Bolt.SLDPRT"))
+        Assert.Equal({"  Plate-1 <Long>|Visible", "  Bolt-1 <Default>|Visible", "  Bolt-2 <Default>|Visible", "  Sub-1 <Default>|Visible", "    Sub-1/Bolt-3 <Default>|Visible", "|"},
                      Rows(MainForm, "Component <Configuration>", "Visibility"))
+        Assert.Equal({"Read OK.", "Not an assembly file type."}, FileStatuses(MainForm))
         Assert.Contains("COMPONENT|Bolt-2||Bolt.SLDPRT|Default|1", File.ReadAllLines(Path.Combine(d, "Frame.SLDASM")))
     End Sub
 
@@ -205,8 +243,9 @@ Public Class ActionTests
     Public Sub NotesListsTheSheetNotes()
         Dim d As String = MakeDocs()
         Run("All Open Documents", "Notes", Sub(f)
-                                           End Sub, Path.Combine(d, "Plate.SLDDRW"))
-        Assert.Equal({"Plate.SLDDRW|Read OK.|Note1|PART PLATE|1"}, Rows(MainForm, "Path and File Name", "Status", "Name", "Text", "Text Count"))
+                                           End Sub, Path.Combine(d, "Plate.SLDDRW"), Path.Combine(d, "Bolt.SLDPRT"))
+        Assert.Equal({"Plate.SLDDRW|Read OK.|Note1|PART PLATE|1", "Bolt.SLDPRT|Not a drawing file type.|||"}, Rows(MainForm, "Path and File Name", "Status", "Name", "Text", "Text Count"))
+        Assert.Equal({"Read OK.", "Not a drawing file type."}, FileStatuses(MainForm))
     End Sub
 
     <Fact>

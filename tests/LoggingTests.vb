@@ -65,6 +65,11 @@ Public Class LoggingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MailWithoutRecipientReportsFailure()
+        Assert.Equal(0, BatchPrintSW.EMail.SendEmail("support@company.example", "support@company.example", Nothing, Nothing, "Exception !", "body"))
+    End Sub
+
     ''' <summary>
     ''' Sets a value of the loaded ErrorHandling section. Mono parses the section anew from the XML
     ''' it holds on every GetSection and never reads the file again, so that XML is changed.

@@ -107,4 +107,17 @@ Public Class PrintTests
         Assert.Contains(texts, Function(s) s.Contains("Please select printer or plotter!"))
         Assert.Empty(sJobs)
     End Sub
+
+    <Fact>
+    Public Sub PrintWithWordForCopiesGetsItsMessage()
+        Dim f = PrintForm({MakeDrawing(TempFolder(), "R2")}, "All Sheets", False)
+        f.txtNumberCopies.Text = "two"
+        Dim sJobs As List(Of String) = Nothing
+
+        Dim texts = Printing(f, 0, sJobs)
+
+        Assert.Contains(texts, Function(s) s.Contains("Please enter a numeric value for the number of copies."))
+        Assert.Empty(sJobs)
+        f.txtNumberCopies.Text = "1"
+    End Sub
 End Class

@@ -75,6 +75,24 @@ Public Class SolidWorksTests
     End Sub
 
     <Fact>
+    Public Sub ConvertAllSheetsWritesOnePdfOfEverySheet()
+        Dim d As String = MakeDocs()
+        Dim p = StartSW(Path.Combine(d, "Bracket.SLDDRW"))
+        Try
+            Dim f = ConvertForm("Active Document", MainForm.chkConvert_ToPDF)
+
+            Answering(Sub() f.btnStartBatch.PerformClick())
+
+            Assert.Equal({"Bracket.SLDDRW Converted OK."}, Results(f))
+            Dim sPdf As String = File.ReadAllText(Path.Combine(d, "Bracket.pdf"))
+            Assert.Contains("(SHEET Sheet1 ", sPdf)
+            Assert.Contains("(SHEET Sheet2 ", sPdf)
+        Finally
+            p.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DependentsConvertsTheTickedRows()
         Dim d As String = MakeDocs()
         Dim p = StartSW(Path.Combine(d, "Frame.SLDASM"))

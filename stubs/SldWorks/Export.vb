@@ -8,7 +8,7 @@
 '                             swSTLBinaryFormat option
 '   .DWG .DXF and the others  plain text: a header line with the format and the source, then the
 '                             document's lines (sheets, views, notes, features, components, bodies);
-'                             DWG/DXF hold the current sheet, at scale 1:1 with swDxfOutputNoScale
+'                             DWG/DXF hold the current sheet, at scale 1:1 with swDxfOutputNoScale 1
 ' Everything written is computed from the open document.
 
 ''' <summary>The document's extension object (Extension): Save As with export settings.</summary>
@@ -31,14 +31,14 @@ Partial Public Class ExportPdfData
     ''' <summary>The sheets to export by name; Nothing for all sheets.</summary>
     Friend sSheets As List(Of String)
 
-    ''' <summary>Which sheets: 1 all, 2 the current one, 3 those named (Sheets holds names or sheet objects).</summary>
+    ''' <summary>Which sheets: 1 all, 2 the current one, 3 those named (Sheets holds their names).</summary>
     Public Function SetSheets(ByVal Which As Integer, ByVal Sheets As Object) As Boolean
         If Which = 1 OrElse Sheets Is Nothing Then
             sSheets = Nothing
         Else
             sSheets = New List(Of String)
             For Each o As Object In Sheets
-                sSheets.Add(If(TypeOf o Is Sheet, DirectCast(o, Sheet).sName, CStr(o)))
+                sSheets.Add(CStr(o))
             Next
         End If
         Return True
@@ -68,7 +68,7 @@ Partial Public Class ModelDoc
                     If Not s_sTextFormats.Contains(sExt) Then Return 1
                     Dim l As New List(Of String) From {sExt.Substring(1) & " export of " & sPath & ", configuration " & oActiveConfiguration.Name}
                     Dim bSheet As Boolean = sExt = ".DWG" OrElse sExt = ".DXF"
-                    If bSheet AndAlso oApp IsNot Nothing AndAlso oApp.GetUserPreferenceToggle(SldWorks.swDxfOutputNoScale) Then l.Add("SCALE 1:1")
+                    If bSheet AndAlso oApp IsNot Nothing AndAlso oApp.GetUserPreferenceIntegerValue(SldWorks.swDxfOutputNoScale) = 1 Then l.Add("SCALE 1:1")
                     If sExt = ".DXF" AndAlso oApp IsNot Nothing Then l.Add("DXF VERSION " & oApp.GetUserPreferenceIntegerValue(SldWorks.swDxfVersion))
                     l.AddRange(ContentLines(If(bSheet AndAlso oCurrentSheet IsNot Nothing, {oCurrentSheet.sName}.ToList, Nothing)))
                     File.WriteAllLines(sFile, l)

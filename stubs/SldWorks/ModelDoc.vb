@@ -236,7 +236,9 @@ Partial Public Class ModelDoc
         Return True
     End Function
 
+    ''' <summary>Nothing for a drawing, which has sheets instead of configurations.</summary>
     Public Function GetConfigurationNames() As Object
+        If sType = "DRAWING" Then Return Nothing
         Return oConfigurations.Select(Function(c) CObj(c.Name)).ToArray
     End Function
 

@@ -183,6 +183,11 @@ Partial Public Class SldWorks
         Return 0
     End Function
 
+    Public Function SetUserPreferenceIntegerValue(ByVal UserPreferenceValue As Integer, ByVal Value As Integer) As Boolean
+        s_oIntegers(UserPreferenceValue) = Value
+        Return True
+    End Function
+
     Public Function GetUserPreferenceDoubleValue(ByVal UserPreferenceValue As Integer) As Double
         If s_oDoubles.ContainsKey(UserPreferenceValue) Then Return s_oDoubles(UserPreferenceValue)
         Return 0
