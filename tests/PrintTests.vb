@@ -96,27 +96,19 @@ Public Class PrintTests
         f.chkUse_Spooler.Checked = False
     End Sub
 
-    <Fact>
-    Public Sub PrintWithoutPrinterGetsItsMessage()
+    ''' <summary>No printer chosen, or a word in the copies box: the message, and nothing printed.</summary>
+    <Theory>
+    <InlineData("", "1", "Please select printer or plotter!")>
+    <InlineData(PRINTER, "two", "Please enter a numeric value for the number of copies.")>
+    Public Sub PrintMistakeGetsItsMessage(ByVal sPrinter As String, ByVal sCopies As String, ByVal sMessage As String)
         Dim f = PrintForm({MakeDrawing(TempFolder(), "R1")}, "All Sheets", False)
-        f.lstPlotDevices.ClearSelected()
+        If sPrinter = "" Then f.lstPlotDevices.ClearSelected()
+        f.txtNumberCopies.Text = sCopies
         Dim sJobs As List(Of String) = Nothing
 
         Dim texts = Printing(f, 0, sJobs)
 
-        Assert.Contains(texts, Function(s) s.Contains("Please select printer or plotter!"))
-        Assert.Empty(sJobs)
-    End Sub
-
-    <Fact>
-    Public Sub PrintWithWordForCopiesGetsItsMessage()
-        Dim f = PrintForm({MakeDrawing(TempFolder(), "R2")}, "All Sheets", False)
-        f.txtNumberCopies.Text = "two"
-        Dim sJobs As List(Of String) = Nothing
-
-        Dim texts = Printing(f, 0, sJobs)
-
-        Assert.Contains(texts, Function(s) s.Contains("Please enter a numeric value for the number of copies."))
+        Assert.Contains(texts, Function(s) s.Contains(sMessage))
         Assert.Empty(sJobs)
         f.txtNumberCopies.Text = "1"
     End Sub
