@@ -1,8 +1,6 @@
 Imports System.IO
 Imports System.Management
 Imports System.Windows.Forms.ListView
-Imports Growl.Connector
-Imports IoTIoP.Publish
 Imports LogDataNet
 Imports System.Runtime.InteropServices
 
