@@ -461,7 +461,7 @@ Public Class clsBatch
         Dim sError As String = ""
         ' Holds one element. Individual mode reuses slot 0 for each file, and combined mode grows
         ' the array.
-        Dim s_ar(0) As String
+        Dim sFilesToZip(0) As String
 
 
         'Add the Status column and set the status to pending
@@ -493,16 +493,16 @@ Public Class clsBatch
                 dtFiles.Rows(lIndex)("Status") = "Zipping..."
                 Application.DoEvents()
 
-                s_ar(0) = dtFiles.Rows(lIndex)("Path and File Name").ToString
+                sFilesToZip(0) = dtFiles.Rows(lIndex)("Path and File Name").ToString
                 ' The zip takes the source name with its extension swapped and the folder dropped,
                 ' so C:\Work\Bracket.SLDPRT gives Bracket.zip. This overwrites the sZipFileName
                 ' property, so after an individual run it holds the last file's zip name.
-                sZipFileName = Path.ChangeExtension(s_ar(0), "zip")
+                sZipFileName = Path.ChangeExtension(sFilesToZip(0), "zip")
                 sZipFileName = Path.GetFileName(sZipFileName)
                 ' The name is joined without a separator, so sZipFileLocation must end in one:
                 ' "D:\Zips\" & "Bracket.zip". An empty DoZip result means success, and any other
                 ' text becomes the row's status.
-                sError = m_cIonicZip.DoZip(s_ar, Me.sZipFileLocation & sZipFileName)
+                sError = m_cIonicZip.DoZip(sFilesToZip, Me.sZipFileLocation & sZipFileName)
                 If sError = "" Then
                     dtFiles.Rows(lIndex)("Status") = "Zipped OK."
                 Else
@@ -513,21 +513,21 @@ Public Class clsBatch
                 dtFiles.Rows(lIndex)("date") = Now   'Set the status date
             Next
         Else
-            'Add all the files in a loop to the s_ar
+            'Add all the files in a loop to the sFilesToZip
             For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
                 ' Fills the last slot and then grows the array by one, so there is always one
                 ' empty slot at the end. Three rows give indices 0 to 3, and the trim that follows
                 ' cuts that back to 0 to 2. With zero rows the trim leaves an empty array.
-                s_ar(UBound(s_ar)) = dtFiles.Rows(lIndex)("Path and File Name").ToString
-                ReDim Preserve s_ar(UBound(s_ar) + 1)
+                sFilesToZip(UBound(sFilesToZip)) = dtFiles.Rows(lIndex)("Path and File Name").ToString
+                ReDim Preserve sFilesToZip(UBound(sFilesToZip) + 1)
                 dtFiles.Rows.Item(lIndex)("Status") = "Zipping..."
             Next
 
             'Remove the last blank ReDim
-            ReDim Preserve s_ar(UBound(s_ar) - 1)
+            ReDim Preserve sFilesToZip(UBound(sFilesToZip) - 1)
 
             'Zip all files
-            sError = m_cIonicZip.DoZip(s_ar, Me.sZipFileLocation & Me.sZipFileName & ".zip")
+            sError = m_cIonicZip.DoZip(sFilesToZip, Me.sZipFileLocation & Me.sZipFileName & ".zip")
             ' One DoZip call covers every file, so all rows get the same status and date. The
             ' archive name is sZipFileLocation & sZipFileName & ".zip", so sZipFileName is
             ' expected without an extension in this mode.
@@ -587,7 +587,7 @@ Public Class clsBatch
         'Display the result in the datagridview
         Me.SetUserDGV1_BatchResults(oForm1.UserDGV1_BatchResults.DataGridView1)
 
-        Dim lvb As Long 'Declared in SolidWorks API help
+        Dim lTextMatches As Long
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
             If m_oForm1.btnExit.Text = "Exit" Then Exit For
@@ -631,7 +631,7 @@ Public Class clsBatch
                         ' passed as the string "Preview" or "Replace", and ToString is needed
                         ' because IIf returns an Object.
                         If TextNoteSearchReplace(dtScreen,
-                                                 lvb,
+                                                 lTextMatches,
                                                  sLookupDataFromExcel,
                                                  sReplaceDataFromExcel,
                                                  oForm1.chkReplace_Text__CaseSensitive.CheckState,
@@ -654,7 +654,7 @@ Public Class clsBatch
                                 If Me.ActivateSheet(nv_SheetsName(lCounter)) Then
 
                                     If TextNoteSearchReplace(dtScreen,
-                                                             lvb,
+                                                             lTextMatches,
                                                              sLookupDataFromExcel,
                                                              sReplaceDataFromExcel,
                                                              oForm1.chkReplace_Text__CaseSensitive.CheckState,
@@ -689,7 +689,7 @@ Public Class clsBatch
                                     If Me.ActivateSheet(nv_SheetsName(lCounter)) Then
 
                                         If TextNoteSearchReplace(dtScreen,
-                                                                 lvb,
+                                                                 lTextMatches,
                                                                  sLookupDataFromExcel,
                                                                  sReplaceDataFromExcel,
                                                                  oForm1.chkReplace_Text__CaseSensitive.CheckState,
@@ -879,7 +879,7 @@ Public Class clsBatch
 
         'Display the result in the datagridview
         Me.SetUserDGV1_BatchResults(oForm1.UserDGV1_BatchResults.DataGridView1)
-        Dim sSaveConfig_SearchSubDirectoriesLocation As String
+        Dim sNewPath As String
 
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
@@ -919,9 +919,9 @@ Public Class clsBatch
                     If oForm1.radSaveConfig_UseInitialSWFileLoc.Checked Then
                         ' Both folder choices go through Path_FixTrailingSeparator, unlike the
                         ' flat-pattern export's own folder box.
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
                     Else
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfig_UseFolder.Text, "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfig_UseFolder.Text, "")
                     End If
 
                     'Force Rebuild and save
@@ -953,9 +953,9 @@ Public Class clsBatch
                                                    oForm1.chkConfigToSTL.Checked,
                                                    oForm1.chkConfigToTif.Checked,
                                                    oForm1.chkConfigToVRML.Checked,
-                                                   sSaveConfig_SearchSubDirectoriesLocation,
+                                                   sNewPath,
                                                    sSaveConfig_FilePrefix,
-                                                   sSaveConfig_SearchSubDirectoriesLocation & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString)) Then
+                                                   sNewPath & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString)) Then
                         dtFiles.Rows(lIndex)("Status") = "Saved OK."
                     Else
                         dtFiles.Rows(lIndex)("Status") = "Error!"
@@ -1000,8 +1000,8 @@ Public Class clsBatch
 
         'Display the result in the datagridview
         Me.SetUserDGV1_BatchResults(oForm1.UserDGV1_BatchResults.DataGridView1)
-        Dim sSaveConfig_SearchSubDirectoriesLocation As String
-        Dim sTempResults As String
+        Dim sNewPath As String
+        Dim sErrorMessage As String
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
             If m_oForm1.btnExit.Text = "Exit" Then Exit For
@@ -1049,9 +1049,9 @@ Public Class clsBatch
 
                     'Set the path name for the saved configurations
                     If oForm1.radSaveConfigAsDrawings_UseInitialSWFileLoc.Checked Then
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
                     Else
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfigAsDrawings_UseFolder.Text, "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfigAsDrawings_UseFolder.Text, "")
                     End If
 
                     'Force Rebuild and save
@@ -1065,16 +1065,16 @@ Public Class clsBatch
                     Else
                         sSaveConfig_FilePrefix = ""
                     End If
-                    sTempResults = Me.SaveConfigurationsAsDrawings(oForm1.chkForceRebuild.Checked,
+                    sErrorMessage = Me.SaveConfigurationsAsDrawings(oForm1.chkForceRebuild.Checked,
                                                                   dtFiles.Rows(lIndex)("Path and File Name").ToString,
-                                                                  sSaveConfig_SearchSubDirectoriesLocation,
+                                                                  sNewPath,
                                                                   sSaveConfig_FilePrefix,
-                                                                  sSaveConfig_SearchSubDirectoriesLocation & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString))
+                                                                  sNewPath & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString))
                     ' An empty string means success. Any other text is shown as the row's status.
-                    If sTempResults = "" Then
+                    If sErrorMessage = "" Then
                         dtFiles.Rows(lIndex)("Status") = "Saved OK."
                     Else
-                        dtFiles.Rows(lIndex)("Status") = sTempResults
+                        dtFiles.Rows(lIndex)("Status") = sErrorMessage
                     End If
 
 
@@ -1116,7 +1116,7 @@ Public Class clsBatch
 
         'Display the result in the datagridview
         Me.SetUserDGV1_BatchResults(oForm1.UserDGV1_BatchResults.DataGridView1)
-        Dim sSaveConfig_SearchSubDirectoriesLocation As String
+        Dim sNewPath As String
 
         'Loop through the files
         For lIndex As Integer = 0 To (dtFiles.Rows.Count - 1)
@@ -1157,9 +1157,9 @@ Public Class clsBatch
                     If oForm1.radSaveConfig_UseInitialSWFileLoc.Checked Then
                         ' Uses the same location radio button and folder box as the
                         ' save-configurations batch. Changing either one affects both batches.
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(Path.GetDirectoryName(dtFiles.Rows(lIndex)("Path and File Name").ToString), "")
                     Else
-                        sSaveConfig_SearchSubDirectoriesLocation = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfig_UseFolder.Text, "")
+                        sNewPath = clsUtil.Path_FixTrailingSeparator(m_oForm1.txtSaveConfig_UseFolder.Text, "")
                     End If
 
                     'Force Rebuild and save
@@ -1179,7 +1179,7 @@ Public Class clsBatch
                                               oForm1.chkBack.Checked,
                                               oForm1.chkView_JPEG.Checked,
                                               oForm1.chkView_TIF.Checked,
-                                              sSaveConfig_SearchSubDirectoriesLocation & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString)) Then
+                                              sNewPath & Path.GetFileNameWithoutExtension(dtFiles.Rows(lIndex)("Path and File Name").ToString)) Then
                         dtFiles.Rows(lIndex)("Status") = "Saved OK."
                     Else
                         dtFiles.Rows(lIndex)("Status") = "Error!"
@@ -1832,7 +1832,7 @@ Public Class clsBatch
         End If
 
         'Copy the structure of dtFiles. We will use that to display it in the datagridview.
-        Dim dtasmex As DataTable = dtFiles.Clone
+        Dim dtScreen As DataTable = dtFiles.Clone
 
         Application.DoEvents()
 
@@ -1850,14 +1850,14 @@ Public Class clsBatch
 
                 'Here, there is nothing to do in SolidWorks and in one single loop. We are just creating and assembly file in the interop.
 
-                GenerateAssembly(dtasmex,
+                GenerateAssembly(dtScreen,
                                 dtPartDataFromExcel,
                                 CInt(oForm1.txtGenerate_Assembly__StartAtRow.Text))
 
             Else
                 dtFiles.Rows(lIndex)("Status") = "Not an assembly file type."
                 'At it to the screen behind the scene datatable
-                dtasmex.Rows.Add(dtFiles.Rows(lIndex)("Path and File Name").ToString, "Not an assembly file type.", Now, "", "")
+                dtScreen.Rows.Add(dtFiles.Rows(lIndex)("Path and File Name").ToString, "Not an assembly file type.", Now, "", "")
             End If
 
             'Set the status date
@@ -1865,14 +1865,14 @@ Public Class clsBatch
         Next
 
         'Display the result in the datagridview (use a screen behind the scene datatable, not dtFiles)
-        oForm1.UserDGV1_BatchResults.DataGridView1.DataSource = dtasmex
+        oForm1.UserDGV1_BatchResults.DataGridView1.DataSource = dtScreen
 
         For lIndex As Integer = 0 To (oForm1.UserDGV1_BatchResults.DataGridView1.Columns.Count - 1)
             'This is needed. Otherwise the DataGridView will set the columns sizes only once when switching between forms.
             oForm1.UserDGV1_BatchResults.DataGridView1.Columns(lIndex).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
         Next
         ' Fill must come after the AllCells loop or be overwritten by it. Indexes 3 and 4 are Old
-        ' Text and New Text, given the column order of dtasmex.
+        ' Text and New Text, given the column order of dtScreen.
         oForm1.UserDGV1_BatchResults.DataGridView1.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         oForm1.UserDGV1_BatchResults.DataGridView1.Columns(4).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 
