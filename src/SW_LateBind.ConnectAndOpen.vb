@@ -307,11 +307,11 @@ Partial Public Class SW_LateBind
     ''' gives 1 and 0.420 by 0.297 gives 2. Files without .slddrw in the path always get 2.
     ''' </summary>
     Private Function AutoSelectOrientation() As Int32
-        Dim swShtLeft As Double
-        Dim swShtBottom As Double
+        Dim dSheetWidth As Double
+        Dim dSheetHeight As Double
         If InStr(LCase(Me.m_swModelDoc.GetPathName()), ".slddrw") > 0 Then
             Try
-                Dim lResult As Long = Me.m_swModelDoc.GetCurrentSheet().GetSize(swShtLeft, swShtBottom)
+                Dim lResult As Long = Me.m_swModelDoc.GetCurrentSheet().GetSize(dSheetWidth, dSheetHeight)
             Catch ex As Exception
 
                 ' When GetSize throws, the size is read from elements 5 and 6 of the sheet
@@ -320,14 +320,14 @@ Partial Public Class SW_LateBind
                 Try
                     myprop = Me.m_swModelDoc.GetCurrentSheet().GetProperties()
                     If IsArray(myprop) Then
-                        swShtLeft = myprop(5)
-                        swShtBottom = myprop(6)
+                        dSheetWidth = myprop(5)
+                        dSheetHeight = myprop(6)
                     End If
                 Catch
                 End Try
 
             End Try
-            If swShtBottom > swShtLeft Then
+            If dSheetHeight > dSheetWidth Then
                 Return 1
             Else
                 Return 2

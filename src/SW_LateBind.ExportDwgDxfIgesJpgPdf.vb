@@ -125,10 +125,9 @@ Partial Public Class SW_LateBind
 #Region "Save to eDrawings Properties"
     Function SaveToeDrawings(ByVal bUseFolder As Object, ByVal sConvertedFileLocation As Object) As Boolean
         Dim sConvertedFile As String
-        ' Despite its name, this holds the full document path, not an extension.
-        Dim sConvertedFileExt As String = GetActiveDocumentFullName()
+        Dim sDocumentFullName As String = GetActiveDocumentFullName()
         ' Upper-casing makes the comparison case-insensitive, so "part.sldprt" gives ".SLDPRT".
-        Dim sSolidWorksExt As String = Path.GetExtension(sConvertedFileExt).ToUpper()
+        Dim sSolidWorksExt As String = Path.GetExtension(sDocumentFullName).ToUpper()
         Dim sConvertedEDrawingsFileExt As String = ""
         Dim lRet As Object
         Dim bResult As Boolean
@@ -140,11 +139,11 @@ Partial Public Class SW_LateBind
         ElseIf sSolidWorksExt = ".SLDDRW" Then
             sConvertedEDrawingsFileExt = ".EDRW"
         Else
-            Logger.Error(New Exception("Incompatible file extension: " & Path.GetExtension(sConvertedFileExt)), "", 0)
+            Logger.Error(New Exception("Incompatible file extension: " & Path.GetExtension(sDocumentFullName)), "", 0)
         End If
 
         ' An unrecognised extension is only logged. Execution still continues to the save below.
-        sConvertedFile = Path.ChangeExtension(sConvertedFileExt, sConvertedEDrawingsFileExt)
+        sConvertedFile = Path.ChangeExtension(sDocumentFullName, sConvertedEDrawingsFileExt)
 
         If bUseFolder = True Then
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)

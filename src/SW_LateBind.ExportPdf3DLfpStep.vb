@@ -22,16 +22,16 @@ Partial Public Class SW_LateBind
         fileType = ".pdf"
 
         Dim swDoc As Object
-        Dim ext As String
+        Dim sFilePath As String
         Dim ErrorSaveAs As Integer
         Dim WarningSaveAs As Integer
         Dim SaveAsOK As Boolean
         Dim v_sheetName() As Object
-        Dim vTempArray As Object
+        Dim oSheet As Object
 
 
-        ext = Me.GetActiveDocumentFullName()
-        Dim sExt As String = System.IO.Path.GetExtension(ext)
+        sFilePath = Me.GetActiveDocumentFullName()
+        Dim sExt As String = System.IO.Path.GetExtension(sFilePath)
 
         If sExt.ToUpper = ".SLDDRW" Then
             'DRAWING
@@ -57,13 +57,13 @@ Partial Public Class SW_LateBind
 
                 If Not chkConvert_SaveSheetsToIndividualPDF Then
                     '' Store sheet names in array
-                    Dim i1 As Integer
-                    For i1 = 0 To sheetCount
+                    Dim iSheet As Integer
+                    For iSheet = 0 To sheetCount
                         ' Activating each sheet in turn leaves the drawing on the last sheet
                         ' afterwards.
-                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(i1))
-                        vTempArray = swDoc.GetCurrentSheet()
-                        v_sheetName(i1) = vTempArray.GetName()
+                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(iSheet))
+                        oSheet = swDoc.GetCurrentSheet()
+                        v_sheetName(iSheet) = oSheet.GetName()
                     Next
 
                     ' Export all sheets
@@ -74,19 +74,19 @@ Partial Public Class SW_LateBind
                     If radUseFolderConvertion Then
                         ' Plain concatenation, so sConvertedFileLocation must already end with a
                         ' path separator.
-                        ext = sConvertedFileLocation & System.IO.Path.GetFileName(ext)
+                        sFilePath = sConvertedFileLocation & System.IO.Path.GetFileName(sFilePath)
                     End If
-                    ' ext becomes folder plus base name with no extension, e.g.
+                    ' sFilePath becomes folder plus base name with no extension, e.g.
                     ' C:\out\Plate.SLDDRW gives C:\out\Plate, then C:\out\Plate_Sheet1.pdf per
                     ' sheet.
-                    ext = clsUtil.Path_FixTrailingSeparator(System.IO.Path.GetDirectoryName(ext), "") & System.IO.Path.GetFileNameWithoutExtension(ext)
+                    sFilePath = clsUtil.Path_FixTrailingSeparator(System.IO.Path.GetDirectoryName(sFilePath), "") & System.IO.Path.GetFileNameWithoutExtension(sFilePath)
 
                     '' Store sheet names in array
-                    Dim i1 As Integer
-                    For i1 = 0 To sheetCount
-                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(i1))
-                        vTempArray = swDoc.GetCurrentSheet()
-                        v_sheetName(i1) = vTempArray
+                    Dim iSheet As Integer
+                    For iSheet = 0 To sheetCount
+                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(iSheet))
+                        oSheet = swDoc.GetCurrentSheet()
+                        v_sheetName(iSheet) = oSheet
 
 
                         Dim v_activeSheet(0) As String
@@ -96,7 +96,7 @@ Partial Public Class SW_LateBind
                         Dim status2 As Boolean = exportSetting.SetSheets(swExportDataSheetsToExport_e.swExportData_ExportCurrentSheet, v_sheetToExport)
                         ' The SaveAs result is ignored here, so a failed sheet does not change the
                         ' True returned below.
-                        m_swModelDoc.Extension.SaveAs(ext & "_" & v_activeSheet(0) & fileType, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
+                        m_swModelDoc.Extension.SaveAs(sFilePath & "_" & v_activeSheet(0) & fileType, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
 
                     Next
                     '*********
@@ -122,13 +122,13 @@ Partial Public Class SW_LateBind
                 ReDim v_sheetName(sheetCount)
 
                 '' Activate the requested sheet
-                Dim i1 As Integer
-                For i1 = 0 To sheetCount
+                Dim iSheet As Integer
+                For iSheet = 0 To sheetCount
                     ' CInt throws on non-numeric text. The text is 1-based: "2" activates index 1.
                     ' A number outside 1 to the sheet count activates nothing, so the sheet
                     ' already current is exported.
-                    If i1 = CInt(txtSpecifySheetNumber) - 1 Then
-                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(i1))
+                    If iSheet = CInt(txtSpecifySheetNumber) - 1 Then
+                        Dim status As Boolean = swDoc.ActivateSheet(v_sheetNames(iSheet))
                         Exit For
                     End If
                 Next
@@ -139,40 +139,40 @@ Partial Public Class SW_LateBind
                 Dim status2 As Boolean = exportSetting.SetSheets(swExportDataSheetsToExport_e.swExportData_ExportCurrentSheet, v_activeSheet)
             End If
 
-            ext = System.IO.Path.ChangeExtension(ext, fileType)
+            sFilePath = System.IO.Path.ChangeExtension(sFilePath, fileType)
             If bUseFolder Then
-                ext = sConvertedFileLocation & System.IO.Path.GetFileName(ext)
+                sFilePath = sConvertedFileLocation & System.IO.Path.GetFileName(sFilePath)
             End If
-            SaveAsOK = m_swModelDoc.Extension.SaveAs(ext, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
+            SaveAsOK = m_swModelDoc.Extension.SaveAs(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
             ' On failure, retry once with the 3D flag inverted.
             If Not SaveAsOK Then
                 exportSetting.ExportAs3D = Not bExportAs3D
-                SaveAsOK = m_swModelDoc.Extension.SaveAs(ext, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
+                SaveAsOK = m_swModelDoc.Extension.SaveAs(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
             End If
 
             ' Checks the file on disk as well as the SaveAs result. This retry also uses the
             ' inverted flag, so after a failed first try it saves with the same setting again.
-            If Not File.Exists(ext) Then
+            If Not File.Exists(sFilePath) Then
                 exportSetting.ExportAs3D = Not bExportAs3D
 
-                SaveAsOK = m_swModelDoc.Extension.SaveAs(ext, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
+                SaveAsOK = m_swModelDoc.Extension.SaveAs(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
 
             End If
 
             SaveToPDF3D = SaveAsOK
 
         Else '(*Routine not in Assembly)
-            ext = Path.ChangeExtension(ext, fileType)
+            sFilePath = Path.ChangeExtension(sFilePath, fileType)
 
             If bUseFolder Then
-                ext = sConvertedFileLocation & System.IO.Path.GetFileName(ext)
+                sFilePath = sConvertedFileLocation & System.IO.Path.GetFileName(sFilePath)
             End If
 
             ' Parts and assemblies get a fresh export-data object and only one attempt, with no 3D
             ' fallback.
             exportSetting = Me.m_swApp.GetExportFileData(swExportDataFileType_e.swExportPdfData)
             exportSetting.ExportAs3D = bExportAs3D
-            SaveAsOK = m_swModelDoc.Extension.SaveAs(ext, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
+            SaveAsOK = m_swModelDoc.Extension.SaveAs(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, swConst.swSaveAsOptions_e.swSaveAsOptions_Silent, exportSetting, ErrorSaveAs, WarningSaveAs)
             SaveToPDF3D = SaveAsOK
         End If
 
@@ -210,16 +210,16 @@ Partial Public Class SW_LateBind
         Dim sdocType As String
         sdocType = ".sldlfp"
 
-        Dim ext As String
+        Dim sFilePath As String
 
         Dim errors As Integer
         Dim warnings As Integer
 
         Dim SaveAsOK As Boolean
 
-        ext = Me.GetActiveDocumentFullName()
-        ext = System.IO.Path.ChangeExtension(ext, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(ext, 0, 0, errors, warnings)
+        sFilePath = Me.GetActiveDocumentFullName()
+        sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
 
         SaveToSLDLFP = SaveAsOK
 
@@ -233,21 +233,21 @@ Partial Public Class SW_LateBind
         Dim sdocType As String
         sdocType = ".sldlfp"
 
-        Dim ext As String
+        Dim sFilePath As String
 
         Dim errors As Integer
         Dim warnings As Integer
 
         Dim SaveAsOK As Boolean
 
-        ext = Me.GetActiveDocumentFullName()
-        ext = System.IO.Path.ChangeExtension(ext, sdocType)
+        sFilePath = Me.GetActiveDocumentFullName()
+        sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
 
         If bUseFolder = True Then
-            ext = sConvertedFileLocation + System.IO.Path.GetFileName(ext)
+            sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(ext, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
 
         SaveToSLDLFP = SaveAsOK
 
@@ -296,16 +296,16 @@ Partial Public Class SW_LateBind
         Dim sdocType As String
         sdocType = ".step"
 
-        Dim ext As String
+        Dim sFilePath As String
 
         Dim errors As Integer
         Dim warnings As Integer
 
         Dim SaveAsOK As Boolean
 
-        ext = Me.GetActiveDocumentFullName()
-        ext = System.IO.Path.ChangeExtension(ext, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(ext, 0, 0, errors, warnings)
+        sFilePath = Me.GetActiveDocumentFullName()
+        sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
 
         SaveToSTEP = SaveAsOK
 
@@ -316,21 +316,21 @@ Partial Public Class SW_LateBind
         Dim sdocType As String
         sdocType = ".step"
 
-        Dim ext As String
+        Dim sFilePath As String
 
         Dim errors As Integer
         Dim warnings As Integer
 
         Dim SaveAsOK As Boolean
 
-        ext = Me.GetActiveDocumentFullName()
-        ext = System.IO.Path.ChangeExtension(ext, sdocType)
+        sFilePath = Me.GetActiveDocumentFullName()
+        sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
 
         If bUseFolder = True Then
-            ext = sConvertedFileLocation + System.IO.Path.GetFileName(ext)
+            sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(ext, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
 
         SaveToSTEP = SaveAsOK
 

@@ -317,7 +317,7 @@ Partial Public Class SW_LateBind
         Dim warnings As Integer
         Dim sConfigName As String = ""
         Dim sErrorMessage As String = ""
-        Dim OpenDrawingStatus As Object = Nothing
+        Dim swDrawingDoc As Object = Nothing
         Try
             Dim bBoolStatus As Boolean
             Dim swView As Object
@@ -329,8 +329,8 @@ Partial Public Class SW_LateBind
             '   swDocPART = 1
             '   swDocASSEMBLY = 2
             '   swDocDRAWING = 3
-            OpenDrawingStatus = m_swApp.OpenDoc6(Path.ChangeExtension(sPathAndFileName, ".SLDDRW"), 3, 33, "", errors, warnings)
-            If OpenDrawingStatus Is Nothing Then
+            swDrawingDoc = m_swApp.OpenDoc6(Path.ChangeExtension(sPathAndFileName, ".SLDDRW"), 3, 33, "", errors, warnings)
+            If swDrawingDoc Is Nothing Then
                 ' Nothing is saved when the drawing cannot be opened.
                 SaveConfigurationsAsDrawings = "Cannot open SLDDRW."
             Else
@@ -354,7 +354,7 @@ Partial Public Class SW_LateBind
                             sConfigName = Left(sConfigName, InStr(1, sConfigName, ":") - 1) & "_" & Mid(sConfigName, InStr(1, sConfigName, ":") + 1)
                         End If
 
-                        swView = OpenDrawingStatus.GetFirstView
+                        swView = swDrawingDoc.GetFirstView
                         swView = swView.GetNextView 'first view is the blank view that always appears in a drawing.
                         While (Not swView Is Nothing)
                             ' Every view after the sheet view is pointed at the current
@@ -366,7 +366,7 @@ Partial Public Class SW_LateBind
 
                         ' Rebuilds so the views show the new configuration before the drawing is
                         ' saved.
-                        OpenDrawingStatus.ForceRebuild()
+                        swDrawingDoc.ForceRebuild()
 
                         If UCase(sNewPathAndFileNameNoEXT & ".SLDDRW") = UCase(sNewPath & sPrefixWithFileName & sConfigName & ".SLDDRW") Then
                             ' handle special case when config name is same as current part/file name.
@@ -375,7 +375,7 @@ Partial Public Class SW_LateBind
                         End If
 
                         'Save the drawing with the correct name for this config in the model doc
-                        If Not OpenDrawingStatus.SaveAs4(sNewPath & sPrefixWithFileName & sConfigName & ".SLDDRW", swSaveAsVersion_e.swSaveAsCurrentVersion, 3, errors, warnings) Then
+                        If Not swDrawingDoc.SaveAs4(sNewPath & sPrefixWithFileName & sConfigName & ".SLDDRW", swSaveAsVersion_e.swSaveAsCurrentVersion, 3, errors, warnings) Then
                             ' Keeps going after a failed save. The returned message does not say
                             ' which configuration failed.
                             sErrorMessage = "Error saving drawing."
@@ -391,7 +391,7 @@ Partial Public Class SW_LateBind
             End If
         Catch ex As Exception
             clsLogToFile.WriteToErrorLog(clsLogToFile.Title.Exception, ex.Message, "")
-            If OpenDrawingStatus IsNot Nothing Then CloseDocument(Path.ChangeExtension(sPathAndFileName, ".SLDDRW"))
+            If swDrawingDoc IsNot Nothing Then CloseDocument(Path.ChangeExtension(sPathAndFileName, ".SLDDRW"))
             Return ex.Message
         End Try
 

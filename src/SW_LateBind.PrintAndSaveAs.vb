@@ -36,7 +36,7 @@ Partial Public Class SW_LateBind
         Dim sTempFilePath As String
         Dim vSheetNames As Object
         Dim sActiveSheetName As String
-        Dim sFileWithOutExt As String = ""
+        Dim sPrintFilePath As String = ""
 
         Try
             ' The spool folder is created even when bUse_Spooler is False.
@@ -79,24 +79,24 @@ Partial Public Class SW_LateBind
                         ' sSpoolPath must end with one. For example, "C:\Spool\" and title
                         ' "Part1.SLDDRW" give "C:\Spool\Part1.plt". A title without an extension
                         ' just gets ".plt" appended.
-                        sFileWithOutExt = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
+                        sPrintFilePath = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
                     Else
                         ' An empty file name prints to sPrinterName instead of to a spool file.
-                        sFileWithOutExt = ""
+                        sPrintFilePath = ""
                     End If
 
                     ' The print goes to the spool folder under a comma-free name and is then
                     ' renamed back to the title's name. For example, "A,B.plt" is printed as
                     ' "AB.plt" and renamed to "A,B.plt". An empty name never contains a comma, so
                     ' direct printing always takes the Else branch.
-                    If sFileWithOutExt.Contains(",") Then
-                        sTempFilePath = sFileWithOutExt
-                        sFileWithOutExt = sFileWithOutExt.Replace(",", "")
+                    If sPrintFilePath.Contains(",") Then
+                        sTempFilePath = sPrintFilePath
+                        sPrintFilePath = sPrintFilePath.Replace(",", "")
 
-                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
                         ' RenameFile takes only a file name, so the renamed file stays in the
                         ' spool folder.
-                        My.Computer.FileSystem.RenameFile(sFileWithOutExt, Path.GetFileName(sTempFilePath))
+                        My.Computer.FileSystem.RenameFile(sPrintFilePath, Path.GetFileName(sTempFilePath))
 
                         ' A failed rename is only logged as a warning. The method still returns
                         ' True.
@@ -104,7 +104,7 @@ Partial Public Class SW_LateBind
                             Logger.Warn("Could not RenameFile to:" & sTempFilePath, "", 0)
                         End If
                     Else
-                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
                     End If
                 Else
                     If iPortraitOrLandscape = 0 Then
@@ -114,24 +114,24 @@ Partial Public Class SW_LateBind
 
                     'Print one sheet at a time
                     If bUse_Spooler Then
-                        sFileWithOutExt = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
+                        sPrintFilePath = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
                     Else
-                        sFileWithOutExt = ""
+                        sPrintFilePath = ""
                     End If
 
-                    If sFileWithOutExt.Contains(",") Then
-                        sTempFilePath = sFileWithOutExt
-                        sFileWithOutExt = sFileWithOutExt.Replace(",", "")
+                    If sPrintFilePath.Contains(",") Then
+                        sTempFilePath = sPrintFilePath
+                        sPrintFilePath = sPrintFilePath.Replace(",", "")
 
-                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
 
-                        My.Computer.FileSystem.RenameFile(sFileWithOutExt, Path.GetFileName(sTempFilePath))
+                        My.Computer.FileSystem.RenameFile(sPrintFilePath, Path.GetFileName(sTempFilePath))
 
                         If System.IO.File.Exists(sTempFilePath) = False Then
                             Logger.Warn("Could not RenameFile to:" & sTempFilePath, "", 0)
                         End If
                     Else
-                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                        m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
                     End If
                 End If
             Else
@@ -142,24 +142,24 @@ Partial Public Class SW_LateBind
 
                 'Print one sheet at a time
                 If bUse_Spooler Then
-                    sFileWithOutExt = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
+                    sPrintFilePath = sSpoolPath & Path.ChangeExtension(CStr(m_swModelDoc.GetTitle), "plt")
                 Else
-                    sFileWithOutExt = ""
+                    sPrintFilePath = ""
                 End If
 
-                If sFileWithOutExt.Contains(",") Then
-                    sTempFilePath = sFileWithOutExt
-                    sFileWithOutExt = sFileWithOutExt.Replace(",", "")
+                If sPrintFilePath.Contains(",") Then
+                    sTempFilePath = sPrintFilePath
+                    sPrintFilePath = sPrintFilePath.Replace(",", "")
 
-                    m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                    m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
 
-                    My.Computer.FileSystem.RenameFile(sFileWithOutExt, Path.GetFileName(sTempFilePath))
+                    My.Computer.FileSystem.RenameFile(sPrintFilePath, Path.GetFileName(sTempFilePath))
 
                     If System.IO.File.Exists(sTempFilePath) = False Then
                         Logger.Warn("Could not RenameFile to:" & sTempFilePath, "", 0)
                     End If
                 Else
-                    m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sFileWithOutExt)
+                    m_swModelDoc.Extension.PrintOut2(iSheetNumber, iNumCopies, True, sPrinterName, sPrintFilePath)
                 End If
             End If
             ' False is returned only when an exception was caught and logged.
@@ -230,17 +230,17 @@ Partial Public Class SW_LateBind
 
     Public Sub DeleteConfig(ByVal DocObj As Object)
         Dim configNames As Object
-        Dim iActiveConfig As Object
-        Dim iConfig As Object
+        Dim oActiveConfig As Object
+        Dim vConfigName As Object
 
         configNames = DocObj.GetConfigurationNames
-        iActiveConfig = DocObj.GetActiveConfiguration
+        oActiveConfig = DocObj.GetActiveConfiguration
 
         ' Every configuration except the active one is deleted. Names are compared with <>, which
         ' uses the file's Option Compare setting.
-        For Each iConfig In configNames
-            If iConfig <> iActiveConfig.Name Then
-                DocObj.DeleteConfiguration2(iConfig)
+        For Each vConfigName In configNames
+            If vConfigName <> oActiveConfig.Name Then
+                DocObj.DeleteConfiguration2(vConfigName)
             End If
         Next
     End Sub

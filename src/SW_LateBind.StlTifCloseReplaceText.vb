@@ -12,15 +12,15 @@ Partial Public Class SW_LateBind
     Public ReadOnly Property GetSTL_Settings() As String
         Get
             Dim sSTL As String = String.Empty
-            Dim bExistingOnly As Boolean
+            Dim bVisible As Boolean
 
-            bExistingOnly = True
+            bVisible = True
             ' Both connection attempts pass True; on failure the empty string is returned and the
             ' caller shows nothing.
-            If Not Get_SW(bExistingOnly) Then
+            If Not Get_SW(bVisible) Then
                 System.Windows.Forms.Application.DoEvents()
-                bExistingOnly = True
-                If Not CreateSW(bExistingOnly) Then
+                bVisible = True
+                If Not CreateSW(bVisible) Then
                     MsgBox("Cannot connect to SolidWorks!" & vbNewLine &
                             "Verify that it is installed and that enough memory is available.")
                     Return sSTL
@@ -213,9 +213,9 @@ Partial Public Class SW_LateBind
         Dim swModel As Object
         Dim swView As Object
         Dim swAnn As Object
-        Dim iNumberOfNotes As Long
-        Dim iNum As Long
-        Dim iTextNum As Long
+        Dim iTextCount As Long
+        Dim iTextIndex As Long
+        Dim iLookupIndex As Long
         Dim sCurrentText As String
 
         swModel = m_swModelDoc
@@ -233,21 +233,21 @@ Partial Public Class SW_LateBind
                 ' Keeps the form responsive while every note in every view is walked.
                 Application.DoEvents()
                 If swAnn.IsCompoundNote Then 'need to do this next loop if compound
-                    iNumberOfNotes = swAnn.GetTextCount
+                    iTextCount = swAnn.GetTextCount
                     ' Compound note text blocks are addressed from 1 through GetTextCount.
-                    For iNum = 1 To iNumberOfNotes
-                        sCurrentText = swAnn.GetTextAtIndex(iNum)
+                    For iTextIndex = 1 To iTextCount
+                        sCurrentText = swAnn.GetTextAtIndex(iTextIndex)
                         ' Index starts one past LBound, so the first entry of each lookup list is
                         ' never searched. sReplaceDataFromExcel is read at the same index and must
                         ' reach at least the same upper bound.
-                        For iTextNum = LBound(sLookupDataFromExcel) + 1 To UBound(sLookupDataFromExcel)
-                            If (DoReplaceString(dtResults, sCurrentText, sLookupDataFromExcel(iTextNum), sReplaceDataFromExcel(iTextNum), bCaseSensitive, sPreviewOrReplace) > 0) = True Then
+                        For iLookupIndex = LBound(sLookupDataFromExcel) + 1 To UBound(sLookupDataFromExcel)
+                            If (DoReplaceString(dtResults, sCurrentText, sLookupDataFromExcel(iLookupIndex), sReplaceDataFromExcel(iLookupIndex), bCaseSensitive, sPreviewOrReplace) > 0) = True Then
                                 ' Any value other than "Replace" only previews and leaves the note
                                 ' unchanged.
                                 If sPreviewOrReplace = "Replace" Then
                                     ' Writes back after every matching entry, not once per text
                                     ' block.
-                                    swAnn.SetTextAtIndex(iNum, sCurrentText)
+                                    swAnn.SetTextAtIndex(iTextIndex, sCurrentText)
                                 End If
                                 ' Counts once per matching lookup entry, so one note that matches
                                 ' three entries adds 3.
@@ -257,8 +257,8 @@ Partial Public Class SW_LateBind
                     Next
                 Else
                     sCurrentText = swAnn.GetText()
-                    For iTextNum = LBound(sLookupDataFromExcel) + 1 To UBound(sLookupDataFromExcel)
-                        If (DoReplaceString(dtResults, sCurrentText, sLookupDataFromExcel(iTextNum), sReplaceDataFromExcel(iTextNum), bCaseSensitive, sPreviewOrReplace) > 0) = True Then
+                    For iLookupIndex = LBound(sLookupDataFromExcel) + 1 To UBound(sLookupDataFromExcel)
+                        If (DoReplaceString(dtResults, sCurrentText, sLookupDataFromExcel(iLookupIndex), sReplaceDataFromExcel(iLookupIndex), bCaseSensitive, sPreviewOrReplace) > 0) = True Then
                             If sPreviewOrReplace = "Replace" Then
                                 swAnn.SetText(sCurrentText)
                             End If

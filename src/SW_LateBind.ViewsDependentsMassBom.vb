@@ -123,7 +123,7 @@ Partial Public Class SW_LateBind
 
     Public Function ListDependents(ByVal chkListDependents_Traverseflag As Boolean, ByVal sPathAndFileName As String, ByRef dtFiles_Results As DataTable) As Boolean
         Try
-            Dim b
+            Dim vDependencies
             Dim i As Long
 
             'IMPORTANT NOTE: as of SOLIDWORKS 2008 SP02 GetDocumentDependencies
@@ -133,18 +133,18 @@ Partial Public Class SW_LateBind
             'Traverse tree
             'Return path
             'Top level only (supported only in 2014 and higher.) 
-            b = m_swApp.GetDocumentDependencies2(sPathAndFileName, chkListDependents_Traverseflag, True, True)
+            vDependencies = m_swApp.GetDocumentDependencies2(sPathAndFileName, chkListDependents_Traverseflag, True, True)
             ' No dependencies still counts as a successful read and writes a single row.
-            If b Is Nothing Then
+            If vDependencies Is Nothing Then
                 dtFiles_Results.Rows.Add(sPathAndFileName, "Read OK.", Now(), "No dependencies", "", "")
                 Return True
             End If
 
-            ' Each dependency takes three consecutive entries in b. The end value is a Double that
+            ' Each dependency takes three consecutive entries in vDependencies. The end value is a Double that
             ' VB rounds to Long, so for 6 entries UBound is 5, (5 - 1) / 3 = 1.33 rounds to 1, and
             ' i runs 0..1, reading indices 0..5.
-            For i = 0 To (UBound(b) - 1) / 3
-                dtFiles_Results.Rows.Add(sPathAndFileName, "Read OK.", Now(), b(3 * i), b(3 * i + 1), b(3 * i + 2))
+            For i = 0 To (UBound(vDependencies) - 1) / 3
+                dtFiles_Results.Rows.Add(sPathAndFileName, "Read OK.", Now(), vDependencies(3 * i), vDependencies(3 * i + 1), vDependencies(3 * i + 2))
             Next
             Return True
         Catch ex As Exception
@@ -162,14 +162,14 @@ Partial Public Class SW_LateBind
         Try
             Dim objExt As Object
             Dim arrRet
-            Dim youCalculationStatus As Integer
+            Dim nCalcStatus As Integer
 
             objExt = m_swModelDoc.Extension
             ' This is set before GetMassProperties so the calculation honours the hidden-bodies
             ' choice.
             objExt.IncludeMassPropertiesOfHiddenBodies() = chkIncludeMassPropertiesOfHiddenBodies
 
-            arrRet = objExt.GetMassProperties(1, youCalculationStatus)
+            arrRet = objExt.GetMassProperties(1, nCalcStatus)
 
             ' SldWorks API help from Dassault Systems asking us to check for nothing, or null here.
             If Not (arrRet Is Nothing) Then
@@ -191,11 +191,11 @@ Partial Public Class SW_LateBind
 
             ' The status is written even when arrRet is Nothing, so a failed calculation still
             ' records why. Codes other than 0, 1 and 2 leave Status unchanged.
-            If youCalculationStatus = 0 Then
+            If nCalcStatus = 0 Then
                 drFile("Status") = "OK."
-            ElseIf youCalculationStatus = 1 Then
+            ElseIf nCalcStatus = 1 Then
                 drFile("Status") = "Calc. failed for an unknown reason."
-            ElseIf youCalculationStatus = 2 Then
+            ElseIf nCalcStatus = 2 Then
                 drFile("Status") = "No body in the model"
             End If
 
@@ -215,23 +215,23 @@ Partial Public Class SW_LateBind
         Try
             Dim numBOMS As Long = 0
 
-            Dim nLevel As Integer
+            Dim nFeaturesToScan As Integer
             Dim objFeature As Object
             Dim objSubFeature As Object
             Dim objAnn As Object
 
             ' The extension check ignores case.
             If Path.GetExtension(drFile("Path and File Name").ToString).ToUpper = ".SLDASM" Then
-                nLevel = 3
+                nFeaturesToScan = 3
             ElseIf Path.GetExtension(drFile("Path and File Name").ToString).ToUpper = ".SLDDRW" Then
-                nLevel = 6
+                nFeaturesToScan = 6
             End If
 
             objFeature = m_swModelDoc.FirstFeature
-            ' Only the first nLevel top-level features are visited: 3 for assemblies, 6 for
-            ' drawings. Any other extension leaves nLevel at 0, so the loop is skipped and a "No
+            ' Only the first nFeaturesToScan top-level features are visited: 3 for assemblies, 6 for
+            ' drawings. Any other extension leaves nFeaturesToScan at 0, so the loop is skipped and a "No
             ' BOM." row is written.
-            For i As Integer = 1 To nLevel
+            For i As Integer = 1 To nFeaturesToScan
                 If Not objFeature Is Nothing Then
                     ' In assemblies, BOM features are looked for among the sub-features of each
                     ' visited feature. In drawings the visited feature itself is checked.
@@ -283,19 +283,19 @@ Partial Public Class SW_LateBind
         Try
             Dim numBOMS As Long = 0
 
-            Dim nLevel As Integer
+            Dim nFeaturesToScan As Integer
             Dim objFeature As Object
             Dim objSubFeature As Object
             Dim objAnn As Object
 
             If Path.GetExtension(drFile("Path and File Name").ToString).ToUpper = ".SLDASM" Then
-                nLevel = 3
+                nFeaturesToScan = 3
             ElseIf Path.GetExtension(drFile("Path and File Name").ToString).ToUpper = ".SLDDRW" Then
-                nLevel = 6
+                nFeaturesToScan = 6
             End If
 
             objFeature = m_swModelDoc.FirstFeature
-            For i As Integer = 1 To nLevel
+            For i As Integer = 1 To nFeaturesToScan
                 If Not objFeature Is Nothing Then
                     If Path.GetExtension(drFile("Path and File Name").ToString).ToUpper = ".SLDASM" Then
                         If Not objFeature.GetFirstSubFeature Is Nothing Then
@@ -381,7 +381,7 @@ Partial Public Class SW_LateBind
 
     Public Function FileSelection_List_Dependents(ByRef oForm1 As Form1, ByVal sPathAndFileName As String, ByRef dtFiles_Results As DataTable) As Boolean
         Try
-            Dim b
+            Dim vDependencies
             Dim i As Long
 
             'IMPORTANT NOTE: as of SOLIDWORKS 2008 SP02 GetDocumentDependencies
@@ -392,11 +392,11 @@ Partial Public Class SW_LateBind
             'Return path
             'Top level only (supported only in 2014 and higher.) 
             With oForm1.chkListDependents_Traverseflag
-                b = m_swApp.GetDocumentDependencies2(sPathAndFileName, .Checked, True, True)
+                vDependencies = m_swApp.GetDocumentDependencies2(sPathAndFileName, .Checked, True, True)
             End With
             ' A file with no dependencies is added with its first column False, unlike the rows
             ' below.
-            If b Is Nothing Then
+            If vDependencies Is Nothing Then
                 dtFiles_Results.Rows.Add(False, sPathAndFileName, "Pending.", "No dependencies", "")
                 Return True
             End If
@@ -407,8 +407,8 @@ Partial Public Class SW_LateBind
             dtFiles_Results.Rows.Add(True, sPathAndFileName, "Pending.", m_swModelDoc.GetTitle, sPathAndFileName)
             ' Same grouping by three as in ListDependents, but only the first two entries of each
             ' group are stored, because these rows have five columns.
-            For i = 0 To (UBound(b) - 1) / 3
-                dtFiles_Results.Rows.Add(True, sPathAndFileName, "Pending.", b(3 * i), b(3 * i + 1))
+            For i = 0 To (UBound(vDependencies) - 1) / 3
+                dtFiles_Results.Rows.Add(True, sPathAndFileName, "Pending.", vDependencies(3 * i), vDependencies(3 * i + 1))
             Next
             Return True
         Catch ex As Exception
