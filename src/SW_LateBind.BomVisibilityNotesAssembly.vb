@@ -283,7 +283,6 @@ Partial Public Class SW_LateBind
         Dim vChildComp As Object
         Dim vChild As Object
         Dim sSpaces As String = ""
-        Dim stmp As String
 
         Dim i As Long
         ' Two spaces per level, so a component at level 3 gets six spaces.
@@ -308,11 +307,9 @@ Partial Public Class SW_LateBind
             drFile.Item("Component <Configuration>") = sSpaces & vChild.Name2 & " <" & vChild.ReferencedConfiguration & ">"
 
             If swConst.swComponentVisibilityState_e.swComponentHidden = vChild.Visible Then
-                stmp = "Hidden"
-                dtFiles_Results.Rows.Add(drFile.Item("Path And File Name"), "Read OK.", Now, sSpaces & vChild.Name2 & " <" & vChild.ReferencedConfiguration & ">", stmp)
+                dtFiles_Results.Rows.Add(drFile.Item("Path And File Name"), "Read OK.", Now, sSpaces & vChild.Name2 & " <" & vChild.ReferencedConfiguration & ">", "Hidden")
             Else
-                stmp = "Visible"
-                dtFiles_Results.Rows.Add(drFile.Item("Path And File Name"), "Read OK.", Now, sSpaces & vChild.Name2 & " <" & vChild.ReferencedConfiguration & ">", stmp)
+                dtFiles_Results.Rows.Add(drFile.Item("Path And File Name"), "Read OK.", Now, sSpaces & vChild.Name2 & " <" & vChild.ReferencedConfiguration & ">", "Visible")
             End If
 
             ' Depth-first: each child's own children are listed directly under it, one level
