@@ -19,7 +19,7 @@ Partial Public Class SW_LateBind
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
         ' SaveAs4 picks the export format from the target extension. The error and warning codes
         ' it writes back are not examined, so only the Boolean result reports failure.
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -43,7 +43,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -95,7 +95,7 @@ Partial Public Class SW_LateBind
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -115,7 +115,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -203,7 +203,7 @@ Partial Public Class SW_LateBind
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -223,7 +223,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -240,7 +240,7 @@ Partial Public Class SW_LateBind
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -259,7 +259,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -275,7 +275,7 @@ Partial Public Class SW_LateBind
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function
@@ -298,7 +298,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation & Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, 0, 0, lErrors, lWarnings)
+        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
 
         Return lRet
     End Function

@@ -219,7 +219,7 @@ Partial Public Class SW_LateBind
 
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
         SaveToSLDLFP = SaveAsOK
 
@@ -247,7 +247,7 @@ Partial Public Class SW_LateBind
             sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
         SaveToSLDLFP = SaveAsOK
 
@@ -305,7 +305,7 @@ Partial Public Class SW_LateBind
 
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
         SaveToSTEP = SaveAsOK
 
@@ -330,7 +330,7 @@ Partial Public Class SW_LateBind
             sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, 0, 0, errors, warnings)
+        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
         SaveToSTEP = SaveAsOK
 

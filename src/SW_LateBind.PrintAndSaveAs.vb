@@ -263,7 +263,7 @@ Partial Public Class SW_LateBind
         ' ran.
         sNewFileName = Path.ChangeExtension(sNewFileName, sOutputFileExt)
         ' Only a return value of 0 from SaveAs3 counts as success.
-        If m_swModelDoc.SaveAs3(sNewFileName, 0, 0) = 0 Then
+        If m_swModelDoc.SaveAs3(sNewFileName, swSaveAsVersion_e.swSaveAsCurrentVersion, 0) = 0 Then
             Return True
         Else
             Return False

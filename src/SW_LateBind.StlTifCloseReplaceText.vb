@@ -65,7 +65,7 @@ Partial Public Class SW_LateBind
         ' Replaces only the last extension: "C:\a\part.SLDPRT" becomes "C:\a\part.stl".
         sFileName = System.IO.Path.ChangeExtension(sFileName, fileExt)
         ' Returns the success flag from SaveAs4; lError and lWarning are discarded.
-        SaveToSTL = m_swModelDoc.SaveAs4(sFileName, 0, 0, lError, lWarning)
+        SaveToSTL = m_swModelDoc.SaveAs4(sFileName, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lError, lWarning)
     End Function
 
     Public Function SaveToSTL(bUseFolder, sConvertedFileLocation) As Boolean
@@ -81,7 +81,7 @@ Partial Public Class SW_LateBind
             ' gives "D:\out\part.stl".
             sFileName = sConvertedFileLocation + System.IO.Path.GetFileName(sFileName)
         End If
-        SaveToSTL = m_swModelDoc.SaveAs4(sFileName, 0, 0, lError, lWarning)
+        SaveToSTL = m_swModelDoc.SaveAs4(sFileName, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lError, lWarning)
     End Function
 #End Region
 
@@ -94,7 +94,7 @@ Partial Public Class SW_LateBind
         Dim fileExt As String = ".tif"
         sFileName = GetActiveDocumentFullName()
         sFileName = System.IO.Path.ChangeExtension(sFileName, fileExt)
-        SaveToTIF = m_swModelDoc.SaveAs4(sFileName, 0, 0, lError, lWarning)
+        SaveToTIF = m_swModelDoc.SaveAs4(sFileName, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lError, lWarning)
     End Function
     Public Function SaveToTIF(bUseFolder, sConvertedFileLocation) As Boolean
         Dim lError As Integer
@@ -107,7 +107,7 @@ Partial Public Class SW_LateBind
         If bUseFolder = True Then
             sFileName = sConvertedFileLocation + System.IO.Path.GetFileName(sFileName)
         End If
-        SaveToTIF = m_swModelDoc.SaveAs4(sFileName, 0, 0, lError, lWarning)
+        SaveToTIF = m_swModelDoc.SaveAs4(sFileName, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lError, lWarning)
     End Function
 #End Region
 

@@ -665,7 +665,7 @@ Public Class clsBatch
                                     End If
 
                                 Else
-                                    MsgBox("SolidWorks generated an error when activated sheet: " & nv_SheetsName(lCounter).ToString, 0, Nothing)
+                                    MsgBox("SolidWorks generated an error when activated sheet: " & nv_SheetsName(lCounter).ToString, MsgBoxStyle.OkOnly, Nothing)
                                 End If
                             Next
                         Else
@@ -699,7 +699,7 @@ Public Class clsBatch
                                             bIsSuccessful = False
                                         End If
                                     Else
-                                        MsgBox("SolidWorks generated an error when activated sheet: " & nv_SheetsName(lCounter).ToString, 0, Nothing)
+                                        MsgBox("SolidWorks generated an error when activated sheet: " & nv_SheetsName(lCounter).ToString, MsgBoxStyle.OkOnly, Nothing)
                                     End If
 
                                 End If

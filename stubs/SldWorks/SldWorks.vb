@@ -13,7 +13,7 @@ Partial Public Class SldWorks
     Private Shared s_oActiveDoc As ModelDoc
     Private Shared s_oToggles As New Dictionary(Of Integer, Boolean)
     ''' <summary>Integer options, preset to SolidWorks' defaults: DXF version R2000 (swDxfVersion 0 = 3), STEP AP214 (swStepAP 75 = 214).</summary>
-    Private Shared s_oIntegers As New Dictionary(Of Integer, Integer) From {{0, 3}, {75, 214}}
+    Private Shared s_oIntegers As New Dictionary(Of Integer, Integer) From {{swDxfVersion, 3}, {75, 214}}
     Private Shared s_oDoubles As New Dictionary(Of Integer, Double)
 
     ''' <summary>The options the exports read (SolidWorks' own numbers, as in src/SwConst.vb).</summary>
