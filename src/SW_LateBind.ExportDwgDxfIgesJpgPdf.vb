@@ -12,16 +12,13 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".dwg"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         ' Only the last extension is replaced, so "Bracket.SLDDRW" becomes "Bracket.dwg".
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
         ' SaveAs4 picks the export format from the target extension. The error and warning codes
         ' it writes back are not examined, so only the Boolean result reports failure.
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     Function SaveToDWG(ByVal bUseFolder As Object, ByVal sConvertedFileLocation As Object) As Boolean
@@ -29,7 +26,6 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".dwg"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         'Set the filename, and extension
         sConvertedFile = GetActiveDocumentFullName()
@@ -43,9 +39,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     ReadOnly Property GetDXF_Settings() As String
@@ -89,15 +83,12 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".dxf"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         'Set the filename, and extension
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     Function SaveToDXF(ByVal bUseFolder As Object, ByVal sConvertedFileLocation As Object) As Boolean
@@ -105,7 +96,6 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".dxf"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         'Set the filename, and extension
         sConvertedFile = GetActiveDocumentFullName()
@@ -115,9 +105,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
 #End Region
@@ -199,13 +187,10 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".igs"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     Function SaveToIGES(ByVal bUseFolder As Object, ByVal sConvertedFileLocation As Object) As Boolean
@@ -213,7 +198,6 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".igs"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         'Set the filename, and extension
         sConvertedFile = GetActiveDocumentFullName()
@@ -223,9 +207,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
 #End Region
@@ -236,13 +218,10 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".jpg"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     Function SaveToJPG(ByVal bUseFolder As Object, ByVal sConvertedFileLocation As Object) As Boolean
@@ -250,7 +229,6 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".jpg"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
@@ -259,9 +237,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation + Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 #End Region
 
@@ -271,13 +247,10 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".pdf"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
     ''' <summary>
@@ -289,7 +262,6 @@ Partial Public Class SW_LateBind
         Dim sConvertedFileExt As String = ".pdf"
         Dim lErrors As Integer
         Dim lWarnings As Integer
-        Dim lRet As Boolean
 
         sConvertedFile = GetActiveDocumentFullName()
         sConvertedFile = Path.ChangeExtension(sConvertedFile, sConvertedFileExt)
@@ -298,9 +270,7 @@ Partial Public Class SW_LateBind
             sConvertedFile = sConvertedFileLocation & Path.GetFileName(sConvertedFile)
         End If
 
-        lRet = m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
-
-        Return lRet
+        Return m_swModelDoc.SaveAs4(sConvertedFile, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, lErrors, lWarnings)
     End Function
 
 #End Region

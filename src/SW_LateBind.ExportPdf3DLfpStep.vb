@@ -202,8 +202,8 @@ Partial Public Class SW_LateBind
     End Function
 
     ''' <summary>
-    ''' The new extension decides the export format. Passing 0 for version and options keeps
-    ''' defaults, and the file goes beside the source.
+    ''' The new extension decides the export format. Passing the current version and no options
+    ''' keeps defaults, and the file goes beside the source.
     ''' </summary>
     Public Function SaveToSLDLFP() As Boolean
 
@@ -215,13 +215,9 @@ Partial Public Class SW_LateBind
         Dim errors As Integer
         Dim warnings As Integer
 
-        Dim SaveAsOK As Boolean
-
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
-
-        SaveToSLDLFP = SaveAsOK
+        SaveToSLDLFP = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
     End Function
 
@@ -238,8 +234,6 @@ Partial Public Class SW_LateBind
         Dim errors As Integer
         Dim warnings As Integer
 
-        Dim SaveAsOK As Boolean
-
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
 
@@ -247,9 +241,7 @@ Partial Public Class SW_LateBind
             sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
-
-        SaveToSLDLFP = SaveAsOK
+        SaveToSLDLFP = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
     End Function
 
@@ -301,13 +293,9 @@ Partial Public Class SW_LateBind
         Dim errors As Integer
         Dim warnings As Integer
 
-        Dim SaveAsOK As Boolean
-
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
-
-        SaveToSTEP = SaveAsOK
+        SaveToSTEP = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
     End Function
 
@@ -321,8 +309,6 @@ Partial Public Class SW_LateBind
         Dim errors As Integer
         Dim warnings As Integer
 
-        Dim SaveAsOK As Boolean
-
         sFilePath = Me.GetActiveDocumentFullName()
         sFilePath = System.IO.Path.ChangeExtension(sFilePath, sdocType)
 
@@ -330,9 +316,7 @@ Partial Public Class SW_LateBind
             sFilePath = sConvertedFileLocation + System.IO.Path.GetFileName(sFilePath)
         End If
 
-        SaveAsOK = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
-
-        SaveToSTEP = SaveAsOK
+        SaveToSTEP = m_swModelDoc.SaveAs4(sFilePath, swSaveAsVersion_e.swSaveAsCurrentVersion, 0, errors, warnings)
 
     End Function
 #End Region
