@@ -685,11 +685,11 @@ Do_NotCheck:
                 sReplaceText(1) = txtReplaceText.Text
 
             Else
-                Dim sFolder As String = txtReplace_Text__Select_Source_ExcelFile.Text
+                Dim sWorkbookName As String = txtReplace_Text__Select_Source_ExcelFile.Text
                 ' Keeps only the text after the last backslash, which is the file name and not a
                 ' folder. "C:\Data\List.xlsx" gives "List.xlsx". With no backslash InStrRev
                 ' returns 0 and the whole text is kept.
-                sFolder = Mid(sFolder, InStrRev(sFolder, "\", Len(sFolder)) + 1)        'Extract the file name from the full path
+                sWorkbookName = Mid(sWorkbookName, InStrRev(sWorkbookName, "\", Len(sWorkbookName)) + 1)        'Extract the file name from the full path
 
                 ' Any result other than 1 is treated as Excel not running.
                 If m_cExcel.ConnectToExcel(True, True, True, True) <> 1 Then
@@ -700,7 +700,7 @@ Do_NotCheck:
                 End If
 
                 'Get the workbook and the active sheet, assign these to static references
-                If Not m_cExcel.GetWorkbookAndActiveSheet(sFolder) Then
+                If Not m_cExcel.GetWorkbookAndActiveSheet(sWorkbookName) Then
                     MsgBox("Excel file not found! Open the Excel file and try again.")
                     ResetInterface()
                     EnableInterface()
@@ -717,8 +717,8 @@ Do_NotCheck:
 
                 ' The start row also goes through CShort, which limits it to 32767. The last
                 ' argument is 0 on both reads.
-                m_cExcel.ReadColumn(CStr(txtReplace_Text__FindTextColumn.Text), sFindText, CShort(txtReplace_Text__StartAtRow.Text), 0)
-                m_cExcel.ReadColumn(CStr(txtReplace_Text__ReplaceTextColumn.Text), sReplaceText, CShort(txtReplace_Text__StartAtRow.Text), 0)
+                m_cExcel.ReadColumn(txtReplace_Text__FindTextColumn.Text, sFindText, CShort(txtReplace_Text__StartAtRow.Text), 0)
+                m_cExcel.ReadColumn(txtReplace_Text__ReplaceTextColumn.Text, sReplaceText, CShort(txtReplace_Text__StartAtRow.Text), 0)
 
                 ' Brings the form back to the front after the Excel reads.
                 Me.Activate()
