@@ -231,8 +231,7 @@ Public Class Logging
             If IO.File.Exists(sFullFileName) Then
                 SyncLock GetType(Logging)
                     ' Returning inside SyncLock still releases the lock.
-                    Dim sRetVal As String = IO.File.ReadAllText(sFullFileName)
-                    Return sRetVal
+                    Return IO.File.ReadAllText(sFullFileName)
                 End SyncLock
             Else
                 sResultMessage = "File not found."
@@ -257,8 +256,7 @@ Public Class Logging
         ' The extension is always appended, so a name of report becomes <folder>\report.txt.
         stb.AppendFormat("{0}\{1}.txt", sFolderName, sFileName)
 
-        Dim s As String = stb.ToString()
-        Return s
+        Return stb.ToString()
     End Function
 
     Protected Shared Function GetFileName(ByVal info As Boolean) As String
@@ -280,8 +278,7 @@ Public Class Logging
                          DateTime.Now.ToString("dd"), _
                          DateTime.Now.ToString("HH"))
 
-        Dim s As String = stb.ToString()
-        Return s
+        Return stb.ToString()
     End Function
 
 

@@ -1,4 +1,3 @@
-Imports System.CodeDom
 Imports System.IO
 Imports Ionic.Zip
 
@@ -31,8 +30,7 @@ Public Class clsIonicZip
                     RaiseEvent DoneWithFile(ifileCounter, sFullPathFileToZip)
                 End If
             Next
-            result = SaveZip(sDestinationZipFile)
-            Return result
+            Return SaveZip(sDestinationZipFile)
         Catch ex As Exception
             Return ex.Message
         End Try
