@@ -1,4 +1,4 @@
-''' <summary>Placeholder types that the form declares and nothing else uses.</summary>
+' Types that the form declares and nothing else uses.
 Public Class LogButton
     Inherits Button
 End Class
