@@ -153,9 +153,7 @@ Public Class ClsSQLServer
         Dim sDbNameQuoted As String = sDbName.Replace("]", "]]")
         Dim sSQL As String = "CREATE DATABASE [" + sDbNameQuoted + "] ON PRIMARY (NAME = [" + sDbNameQuoted + "_data], FILENAME = '" + sFilePath(0).Replace("'", "''") + "', SIZE = 8MB, MAXSIZE = 2TB, FILEGROWTH = 10%) LOG ON (NAME = [" + sDbNameQuoted + "_log], FILENAME = '" + sFilePath(1).Replace("'", "''") + "', SIZE = 8MB, MAXSIZE = 2TB, FILEGROWTH = 10%);"
 
-        Dim iResult As Integer = ExecuteNonQuery(sSQL, sResultMessage)
-
-        Return iResult
+        Return ExecuteNonQuery(sSQL, sResultMessage)
     End Function
     ''' <summary>
     ''' Returns the provider's "Tables" metadata collection, one row per table with TABLE_CATALOG,
@@ -168,9 +166,9 @@ Public Class ClsSQLServer
         Try
             sqlConnection.Open()
 
-            Dim xyz As DataTable = sqlConnection.GetSchema("Tables")
+            Dim dtTables As DataTable = sqlConnection.GetSchema("Tables")
             sqlConnection.Close()
-            Return xyz
+            Return dtTables
         Catch e As SqlException
             sqlConnection.Close()
             EMail.SendEmail("support@vendor.example", "support@vendor.example", {"support@vendor.example"}, Nothing, "Exception GetSchemaTables", e.Message)
@@ -516,7 +514,7 @@ Public Class ClsSQLServer
                 For Each dataRow As DataRow In dt.Rows
                     iResult = iResult + 1
                     ' da.SelectCommand is this same myCommand, so parameters added through it bind
-                    ' on the command run at 413. The Clear drops the previous row's values;
+                    ' on the command run below. The Clear drops the previous row's values;
                     ' without it the second row would add every @name a second time.
                     da = New SqlDataAdapter(myCommand)
                     da.SelectCommand.Parameters.Clear()
@@ -885,15 +883,15 @@ Public Class ClsSQLServer
             iPartTransId = CInt(command.ExecuteScalar())
 
 
-            Dim dBefore As Double
-            Dim dAfter As Double
-            Dim ds1 As New DataSet()
-            Dim ds2 As New DataSet()
+            Dim dReceiptQtyBefore As Double
+            Dim dIssueQtyBefore As Double
+            Dim dsReceiptLocation As New DataSet()
+            Dim dsIssueLocation As New DataSet()
 
             If iTransactionType = 1 Then 'Receipt
                 ' The part (only once) exists in the following state: -1 not there  0 d.e. Qty=0, 0<Qty< big
 
-                'get dBefore
+                'get dReceiptQtyBefore
                 sql = " SELECT " & _
                 "  tbPartLocation.Qty " & _
                 " FROM " & _
@@ -904,13 +902,13 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds1)
+                da.Fill(dsReceiptLocation)
                 ' A location without a row for this part counts as 0.
-                If ds1.Tables(0).Rows.Count = 0 Then dBefore = 0
-                If ds1.Tables(0).Rows.Count = 1 Then dBefore = CDbl(ds1.Tables(0).Rows(0)("Qty"))
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then dReceiptQtyBefore = 0
+                If dsReceiptLocation.Tables(0).Rows.Count = 1 Then dReceiptQtyBefore = CDbl(dsReceiptLocation.Tables(0).Rows(0)("Qty"))
                 ' The Catch copies ex.Message into sResultMessage, which is the same text set
                 ' here.
-                If ds1.Tables(0).Rows.Count > 1 Then
+                If dsReceiptLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
@@ -919,51 +917,50 @@ Public Class ClsSQLServer
             ElseIf iTransactionType = 2 Or iTransactionType = 3 Then 'Issue
                 ' The part (only once) must exist Qty > 0 otherwise there is an error
 
-                'get dAfter
+                'get dIssueQtyBefore
                 sql = " SELECT " & _
                 "  tbPartLocation.Qty " & _
                 " FROM " & _
                 "  tbPartLocation " & _
                 " WHERE " & _
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                ' dAfter is the source stock read before the issue; it is later written as
-                ' BeforeQty of tbPartTranIssue.
+                ' dIssueQtyBefore is later written as BeforeQty of tbPartTranIssue.
                 da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds2)
-                If ds2.Tables(0).Rows.Count = 0 Then dAfter = 0
-                If ds2.Tables(0).Rows.Count = 1 Then dAfter = CDbl(ds2.Tables(0).Rows(0)("Qty"))
-                If ds2.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsIssueLocation)
+                If dsIssueLocation.Tables(0).Rows.Count = 0 Then dIssueQtyBefore = 0
+                If dsIssueLocation.Tables(0).Rows.Count = 1 Then dIssueQtyBefore = CDbl(dsIssueLocation.Tables(0).Rows(0)("Qty"))
+                If dsIssueLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
 
             ElseIf iTransactionType = 4 Then 'Move
 
-                'get dBefore
+                'get dReceiptQtyBefore
                 sql = " SELECT " & _
                 "  tbPartLocation.Qty " & _
                 " FROM " & _
                 "  tbPartLocation " & _
                 " WHERE " & _
                 "  tbPartLocation.WarehouseName = @WarehouseName AND tbPartLocation.LocationId = @LocationId AND tbPartLocation.PartNo = @PartNo"
-                ' A move reads both ends before changing anything: dBefore at the destination
-                ' (...AddReceipt), dAfter at the source (...AddIssue).
+                ' A move reads both ends before changing anything: dReceiptQtyBefore at the
+                ' destination (...AddReceipt), dIssueQtyBefore at the source (...AddIssue).
                 da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds1)
-                If ds1.Tables(0).Rows.Count = 0 Then dBefore = 0
-                If ds1.Tables(0).Rows.Count = 1 Then dBefore = CDbl(ds1.Tables(0).Rows(0)("Qty"))
-                If ds1.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsReceiptLocation)
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then dReceiptQtyBefore = 0
+                If dsReceiptLocation.Tables(0).Rows.Count = 1 Then dReceiptQtyBefore = CDbl(dsReceiptLocation.Tables(0).Rows(0)("Qty"))
+                If dsReceiptLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
 
-                'get dAfter
+                'get dIssueQtyBefore
                 sql = " SELECT " & _
                 "  tbPartLocation.Qty " & _
                 " FROM " & _
@@ -974,10 +971,10 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue), _
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue), _
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds2)
-                If ds2.Tables(0).Rows.Count = 0 Then dAfter = 0
-                If ds2.Tables(0).Rows.Count = 1 Then dAfter = CDbl(ds2.Tables(0).Rows(0)("Qty"))
-                If ds2.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsIssueLocation)
+                If dsIssueLocation.Tables(0).Rows.Count = 0 Then dIssueQtyBefore = 0
+                If dsIssueLocation.Tables(0).Rows.Count = 1 Then dIssueQtyBefore = CDbl(dsIssueLocation.Tables(0).Rows(0)("Qty"))
+                If dsIssueLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
@@ -1026,7 +1023,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If ds1.Tables(0).Rows.Count = 0 Then
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then
                     ' The INSERT runs when the location has no row for the part, the UPDATE
                     ' otherwise, also on a row holding 0; e.g. no row plus 12 received inserts 12,
                     ' while 30 plus 12 updates to 42.
@@ -1041,7 +1038,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
@@ -1066,7 +1063,7 @@ Public Class ClsSQLServer
                               " AND LocationId = @LocationId " & _
                               " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
@@ -1130,7 +1127,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToWarehouseName", HiddenWarehouseNameAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToLocationId", HiddenLocationIdAddReceipt))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dBefore.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dReceiptQtyBefore.ToString()))
                 ' The log keeps the quantity text as entered, while tbPartLocation got the
                 ' computed total.
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString())) 'Positive number
@@ -1160,11 +1157,11 @@ Public Class ClsSQLServer
                 ' Exactly nothing left deletes the row, e.g. 10 - 10; otherwise the difference is
                 ' stored, e.g. 10 - 4 leaves 6. More than the stock, e.g. 12 out of 10, or a
                 ' location without a row for the part is refused and rolls back.
-                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                If dsIssueLocation.Tables(0).Rows.Count = 0 OrElse dIssueQtyBefore < CDbl(txtQtyBeingMoved) Then
                     sResultMessage = "Error AddPartTransaction, not enough stock!"
                     Throw New Exception("Error AddPartTransaction, not enough stock!")
                 End If
-                If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
+                If (dIssueQtyBefore - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
                     'tbPartLocation
@@ -1207,7 +1204,7 @@ Public Class ClsSQLServer
                                " AND LocationId = @LocationId " & _
                                " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dAfter - CDbl(txtQtyBeingMoved)).ToString()))
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dIssueQtyBefore - CDbl(txtQtyBeingMoved)).ToString()))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue))
@@ -1267,7 +1264,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromWarehouseName", HiddenWarehouseNameAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromLocationId", HiddenLocationIdAddIssue))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dAfter.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dIssueQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -1326,11 +1323,11 @@ Public Class ClsSQLServer
                 iResult = command.ExecuteNonQuery()
 
                 ' The source side of a move follows the same rules as an issue.
-                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                If dsIssueLocation.Tables(0).Rows.Count = 0 OrElse dIssueQtyBefore < CDbl(txtQtyBeingMoved) Then
                     sResultMessage = "Error AddPartTransaction, not enough stock!"
                     Throw New Exception("Error AddPartTransaction, not enough stock!")
                 End If
-                If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
+                If (dIssueQtyBefore - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
                     'tbPartLocation
@@ -1374,7 +1371,7 @@ Public Class ClsSQLServer
                                " AND LocationId = @LocationId " & _
                                " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dAfter - CDbl(txtQtyBeingMoved)).ToString()))
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dIssueQtyBefore - CDbl(txtQtyBeingMoved)).ToString()))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue))
@@ -1398,7 +1395,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If ds1.Tables(0).Rows.Count = 0 Then
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then
                     ' The destination side follows the receipt rule, using the row read at the
                     ' start.
                     sql = " INSERT INTO " & _
@@ -1412,7 +1409,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
@@ -1437,7 +1434,7 @@ Public Class ClsSQLServer
                               " AND LocationId = @LocationId " &
                               " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
@@ -1503,7 +1500,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromWarehouseName", HiddenWarehouseNameAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromLocationId", HiddenLocationIdAddIssue))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dAfter.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dIssueQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -1562,7 +1559,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToWarehouseName", HiddenWarehouseNameAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToLocationId", HiddenLocationIdAddReceipt))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dBefore.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dReceiptQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString())) 'Positive number
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -1736,7 +1733,7 @@ Public Class ClsSQLServer
                     i = i + 1
                 Loop While i <= 10000
                 ' After 10000 clashes no name is set and the insert below is skipped; if the part
-                ' lookup passes, the Commit at 1586 still keeps the sequence advanced by 10000.
+                ' lookup passes, the Commit below still keeps the sequence advanced by 10000.
                 If iAlreadyCreated > 0 Then
                     sResultMessage = "Error, Work Order Name already used: " & iAlreadyCreated.ToString()
                 End If
@@ -1774,16 +1771,16 @@ Public Class ClsSQLServer
                     da.SelectCommand.Parameters.AddWithValue("@" + objectParam.Key, objectParam.Value)
                 End If
             Next
-            Dim ds1 As New DataSet()
+            Dim dsPart As New DataSet()
 
             command.CommandText = sql
-            da.Fill(ds1)
+            da.Fill(dsPart)
 
 
             ' Zero rows, an unknown part, also land in Else and get this message. An empty sPartNo
             ' is sent as NULL and matches no row.
-            If ds1.Tables(0).Rows.Count = 1 Then
-                sPartNo = ds1.Tables(0).Rows(0)("PartNo").ToString()
+            If dsPart.Tables(0).Rows.Count = 1 Then
+                sPartNo = dsPart.Tables(0).Rows(0)("PartNo").ToString()
             Else
                 sResultMessage = "Error more than 1 row returned!"
                 ' Returns inside the Try without a commit; closing the connection in Finally rolls
@@ -1898,15 +1895,15 @@ Public Class ClsSQLServer
                     da.SelectCommand.Parameters.AddWithValue("@" + objectParam.Key, objectParam.Value)
                 End If
             Next
-            Dim ds1 As New DataSet()
+            Dim dsComponentLine As New DataSet()
 
             command.CommandText = sql
-            da.Fill(ds1)
+            da.Fill(dsComponentLine)
 
-            If ds1.Tables(0).Rows.Count = 1 Then
+            If dsComponentLine.Tables(0).Rows.Count = 1 Then
                 ' ISNULL in the SELECT turns a NULL QtyReceived into 0, so a line with nothing
                 ' received can be removed.
-                If CDbl(ds1.Tables(0).Rows(0)("QtyReceived")) > 0 Then
+                If CDbl(dsComponentLine.Tables(0).Rows(0)("QtyReceived")) > 0 Then
                     'The part can not be removed, if qty has already been received
                     sResultMessage = "Part cannot be removed because qty has already been received!"
                     Return 0
@@ -2015,7 +2012,7 @@ Public Class ClsSQLServer
             '-----------------------------------
 
             'Next PickListNo
-            Dim ds2 As New DataSet()
+            Dim dsPickListNo As New DataSet()
             sql = " SELECT " & _
             "  ISNULL(MAX(PickListNo), 0) as PickListNo" & _
             " FROM " & _
@@ -2023,18 +2020,18 @@ Public Class ClsSQLServer
 
             da = New SqlDataAdapter(sql, myConnection)
             da.SelectCommand.Transaction = transaction
-            da.Fill(ds2)
+            da.Fill(dsPickListNo)
             Dim iPickListNo As Integer
-            If ds2.Tables(0).Rows.Count = 1 Then
+            If dsPickListNo.Tables(0).Rows.Count = 1 Then
                 ' The next pick list number is the highest in tbPartAllocation plus one, e.g. 41
                 ' gives 42; an empty table gives ISNULL 0, so the first list is 1.
-                iPickListNo = CInt(ds2.Tables(0).Rows(0)("PickListNo")) + 1
+                iPickListNo = CInt(dsPickListNo.Tables(0).Rows(0)("PickListNo")) + 1
             Else
                 sResultMessage = "Error InsertInto_tbPartAllocationByOrder, PickListNo!"
                 Throw New Exception("Error InsertInto_tbPartAllocationByOrder, PickListNo!")
             End If
 
-            Dim ds1 As New DataSet()
+            Dim dsComponents As New DataSet()
 
             'GET tbWoComponent
             If sOrderType = "WO" Then
@@ -2072,7 +2069,7 @@ Public Class ClsSQLServer
                 Next
 
                 command.CommandText = sql
-                da.Fill(ds1)
+                da.Fill(dsComponents)
 
             ElseIf sOrderType = "SO" Then
                 sql = " FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE FUTURE " & _
@@ -2108,7 +2105,7 @@ Public Class ClsSQLServer
                 Next
 
                 command.CommandText = sql
-                da.Fill(ds1)
+                da.Fill(dsComponents)
 
             Else 'Wrong ordertype
                 ' Returns 0 without setting sResultMessage; only the log says why. Nothing is
@@ -2119,7 +2116,7 @@ Public Class ClsSQLServer
 
 
             ' Lines are handled in LineNo order; a failure on any line rolls back every line.
-            For Each row As DataRow In ds1.Tables(0).Rows
+            For Each row As DataRow In dsComponents.Tables(0).Rows
 
                 ' CANCEL all unconsumed amounts, because
                 '                               1. they are physically consumed
@@ -2140,8 +2137,8 @@ Public Class ClsSQLServer
                 ' QtyCanceled = allocated - issued, e.g. 10 allocated and 4 issued cancels 6. Rows
                 ' already cancelled are skipped, so only allocations still open are changed. This
                 ' runs before stock is read, so this order's own earlier allocations no longer
-                ' reduce the stock it can take at 1906, which reads only rows where QtyCanceled is
-                ' NULL.
+                ' reduce the stock it can take in the open-allocation SELECT below, which reads
+                ' only rows where QtyCanceled is NULL.
                 parameters = New List(Of KeyValuePair(Of String, Object))()
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
@@ -2163,7 +2160,7 @@ Public Class ClsSQLServer
                 command.CommandText = sql
                 command.ExecuteNonQuery()
 
-                Dim ds10 As New DataSet()
+                Dim dsStock As New DataSet()
                 sql = " SELECT " & _
                         "  LocationId, " & _
                         "  WarehouseName, " & _
@@ -2174,16 +2171,16 @@ Public Class ClsSQLServer
                               " PartNo = @PartNo ORDER BY " & _
                         "  Qty "
 
-                ' Stock rows come back in ascending Qty, the order in which the loop at 1943 takes
-                ' them.
+                ' Stock rows come back in ascending Qty, the order in which the allocation loop
+                ' below takes them.
                 da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                     New KeyValuePair(Of String, Object)("PartNo", row("PartNo").ToString()))
-                da.Fill(ds10)
+                da.Fill(dsStock)
                 ' A part with no stock rows gets nothing allocated; the cancellation above still
                 ' stands.
-                If ds10.Tables(0).Rows.Count <> 0 Then
+                If dsStock.Tables(0).Rows.Count <> 0 Then
                     'get all the other reserved (on purpose, reminder for other orders, but not issued yet) parts
-                    Dim ds20 As New DataSet()
+                    Dim dsOpenAllocations As New DataSet()
                     sql = " SELECT " & _
                             "  tbPartAllocation.OrderName, " & _
                             "  tbPartAllocation.LineNo, " & _
@@ -2198,27 +2195,27 @@ Public Class ClsSQLServer
 
                     da = CreateParameterizedAdapter(sql, myConnection, transaction, _
                         New KeyValuePair(Of String, Object)("PartNo", row("PartNo").ToString()))
-                    da.Fill(ds20)
+                    da.Fill(dsOpenAllocations)
                     ' Every open allocation of the part counts here, whatever order it belongs to.
-                    If ds20.Tables(0).Rows.Count > 0 Then 'Already reserved parts by other orders
+                    If dsOpenAllocations.Tables(0).Rows.Count > 0 Then 'Already reserved parts by other orders
                         'Substract these parts from the total location qty
-                        For Each row2 As DataRow In ds20.Tables(0).Rows
-                            Dim ds30() As DataRow
-                            ds30 = ds10.Tables(0).Select(" LocationId ='" + row2("LocationId").ToString().Replace("'", "''") + "' AND WarehouseName ='" + row2("WarehouseName").ToString().Replace("'", "''") + "'")
+                        For Each row2 As DataRow In dsOpenAllocations.Tables(0).Rows
+                            Dim drStockAtLocation() As DataRow
+                            drStockAtLocation = dsStock.Tables(0).Select(" LocationId ='" + row2("LocationId").ToString().Replace("'", "''") + "' AND WarehouseName ='" + row2("WarehouseName").ToString().Replace("'", "''") + "'")
                             ' An allocation at a location with no stock row matches nothing and is
                             ' ignored; two matches throw.
-                            If ds30.Length = 1 Then
+                            If drStockAtLocation.Length = 1 Then
                                 ' Only the in-memory copy changes; tbPartLocation itself is not
                                 ' updated.
-                                ds30(0)("Qty") = CDbl(ds30(0)("Qty")) - CDbl(row2("QtyAllocated"))
+                                drStockAtLocation(0)("Qty") = CDbl(drStockAtLocation(0)("Qty")) - CDbl(row2("QtyAllocated"))
                                 ' Stock held beyond what is on hand, e.g. 20 on hand and 25 held,
                                 ' gives -5 and rolls back the whole pick list, including the
                                 ' cancellations already made.
-                                If CDbl(ds30(0)("Qty")) < 0 Then
+                                If CDbl(drStockAtLocation(0)("Qty")) < 0 Then
                                     sResultMessage = "Error InsertInto_tbPartAllocationByOrder, Qty < 0 for PartNo =" + row("PartNo").ToString()
                                     Throw New Exception("Error InsertInto_tbPartAllocationByOrder, Qty < 0 for PartNo =" + row("PartNo").ToString())
                                 End If
-                            ElseIf ds30.Length > 1 Then
+                            ElseIf drStockAtLocation.Length > 1 Then
                                 sResultMessage = "Error InsertInto_tbPartAllocationByOrder, more than 1 identical locations for PartNo =" + row("PartNo").ToString()
                                 Throw New Exception("Error InsertInto_tbPartAllocationByOrder, more than 1 identical locations for PartNo =" + row("PartNo").ToString())
                             End If
@@ -2229,7 +2226,7 @@ Public Class ClsSQLServer
                 'Allocating the remaining parts
                 Dim dQtyNeeded As Double = CDbl(row("QtyOrdered"))
                 Dim dQtyToBeAllocated As Double = 0.0
-                For Each row2 As DataRow In ds10.Tables(0).Rows
+                For Each row2 As DataRow In dsStock.Tables(0).Rows
                     If dQtyNeeded <= CDbl(row2("Qty")) Then
                         dQtyToBeAllocated = dQtyNeeded
                         dQtyNeeded = 0
@@ -2365,15 +2362,15 @@ Public Class ClsSQLServer
             iPartTransId = CInt(command.ExecuteScalar())
 
 
-            Dim dBefore As Double
-            Dim dAfter As Double
-            Dim ds1 As New DataSet()
-            Dim ds2 As New DataSet()
+            Dim dReceiptQtyBefore As Double
+            Dim dIssueQtyBefore As Double
+            Dim dsReceiptLocation As New DataSet()
+            Dim dsIssueLocation As New DataSet()
 
             If iTransactionType = 1 Then 'Receipt
                 ' The part (only once) exists in the following state: -1 not there  0 d.e. Qty=0, 0<Qty< big
 
-                'get dBefore
+                'get dReceiptQtyBefore
                 sql = " SELECT " &
                 "  tbPartLocation.Qty " &
                 " FROM " &
@@ -2384,10 +2381,10 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds1)
-                If ds1.Tables(0).Rows.Count = 0 Then dBefore = 0
-                If ds1.Tables(0).Rows.Count = 1 Then dBefore = CDbl(ds1.Tables(0).Rows(0)("Qty"))
-                If ds1.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsReceiptLocation)
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then dReceiptQtyBefore = 0
+                If dsReceiptLocation.Tables(0).Rows.Count = 1 Then dReceiptQtyBefore = CDbl(dsReceiptLocation.Tables(0).Rows(0)("Qty"))
+                If dsReceiptLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
@@ -2396,7 +2393,7 @@ Public Class ClsSQLServer
             ElseIf iTransactionType = 2 Or iTransactionType = 3 Then 'Issue
                 ' The part (only once) must exist Qty > 0 otherwise there is an error
 
-                'get dAfter
+                'get dIssueQtyBefore
                 sql = " SELECT " &
                 "  tbPartLocation.Qty " &
                 " FROM " &
@@ -2407,17 +2404,17 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds2)
-                If ds2.Tables(0).Rows.Count = 0 Then dAfter = 0
-                If ds2.Tables(0).Rows.Count = 1 Then dAfter = CDbl(ds2.Tables(0).Rows(0)("Qty"))
-                If ds2.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsIssueLocation)
+                If dsIssueLocation.Tables(0).Rows.Count = 0 Then dIssueQtyBefore = 0
+                If dsIssueLocation.Tables(0).Rows.Count = 1 Then dIssueQtyBefore = CDbl(dsIssueLocation.Tables(0).Rows(0)("Qty"))
+                If dsIssueLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
 
             ElseIf iTransactionType = 4 Then 'Move
 
-                'get dBefore
+                'get dReceiptQtyBefore
                 sql = " SELECT " &
                 "  tbPartLocation.Qty " &
                 " FROM " &
@@ -2428,15 +2425,15 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds1)
-                If ds1.Tables(0).Rows.Count = 0 Then dBefore = 0
-                If ds1.Tables(0).Rows.Count = 1 Then dBefore = CDbl(ds1.Tables(0).Rows(0)("Qty"))
-                If ds1.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsReceiptLocation)
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then dReceiptQtyBefore = 0
+                If dsReceiptLocation.Tables(0).Rows.Count = 1 Then dReceiptQtyBefore = CDbl(dsReceiptLocation.Tables(0).Rows(0)("Qty"))
+                If dsReceiptLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
 
-                'get dAfter
+                'get dIssueQtyBefore
                 sql = " SELECT " &
                 "  tbPartLocation.Qty " &
                 " FROM " &
@@ -2447,10 +2444,10 @@ Public Class ClsSQLServer
                     New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue),
                     New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddIssue),
                     New KeyValuePair(Of String, Object)("PartNo", sPartNo))
-                da.Fill(ds2)
-                If ds2.Tables(0).Rows.Count = 0 Then dAfter = 0
-                If ds2.Tables(0).Rows.Count = 1 Then dAfter = CDbl(ds2.Tables(0).Rows(0)("Qty"))
-                If ds2.Tables(0).Rows.Count > 1 Then
+                da.Fill(dsIssueLocation)
+                If dsIssueLocation.Tables(0).Rows.Count = 0 Then dIssueQtyBefore = 0
+                If dsIssueLocation.Tables(0).Rows.Count = 1 Then dIssueQtyBefore = CDbl(dsIssueLocation.Tables(0).Rows(0)("Qty"))
+                If dsIssueLocation.Tables(0).Rows.Count > 1 Then
                     sResultMessage = "Error AddPartTransaction, more than 1 row returned!"
                     Throw New Exception("Error AddPartTransaction, more than 1 row returned!")
                 End If
@@ -2498,7 +2495,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If ds1.Tables(0).Rows.Count = 0 Then
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then
                     sql = " INSERT INTO " &
                           " tbPartLocation " &
                           " ( " &
@@ -2510,7 +2507,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
@@ -2535,7 +2532,7 @@ Public Class ClsSQLServer
                               " AND LocationId = @LocationId " &
                               " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
@@ -2597,7 +2594,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToWarehouseName", HiddenWarehouseNameAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToLocationId", HiddenLocationIdAddReceipt))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dBefore.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dReceiptQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString())) 'Positive number
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -2621,11 +2618,11 @@ Public Class ClsSQLServer
 
             ElseIf iTransactionType = 2 Or iTransactionType = 3 Then 'Issue      3 Modify
 
-                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                If dsIssueLocation.Tables(0).Rows.Count = 0 OrElse dIssueQtyBefore < CDbl(txtQtyBeingMoved) Then
                     sResultMessage = "Error AddPartTransaction, not enough stock!"
                     Throw New Exception("Error AddPartTransaction, not enough stock!")
                 End If
-                If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
+                If (dIssueQtyBefore - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
                     'tbPartLocation
@@ -2668,7 +2665,7 @@ Public Class ClsSQLServer
                                " AND LocationId = @LocationId " &
                                " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dAfter - CDbl(txtQtyBeingMoved)).ToString()))
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dIssueQtyBefore - CDbl(txtQtyBeingMoved)).ToString()))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue))
@@ -2728,7 +2725,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromWarehouseName", HiddenWarehouseNameAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromLocationId", HiddenLocationIdAddIssue))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dAfter.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dIssueQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -2784,11 +2781,11 @@ Public Class ClsSQLServer
                 command.CommandText = sql
                 iResult = command.ExecuteNonQuery()
 
-                If ds2.Tables(0).Rows.Count = 0 OrElse dAfter < CDbl(txtQtyBeingMoved) Then
+                If dsIssueLocation.Tables(0).Rows.Count = 0 OrElse dIssueQtyBefore < CDbl(txtQtyBeingMoved) Then
                     sResultMessage = "Error AddPartTransaction, not enough stock!"
                     Throw New Exception("Error AddPartTransaction, not enough stock!")
                 End If
-                If (dAfter - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
+                If (dIssueQtyBefore - CDbl(txtQtyBeingMoved) = 0) Then 'Move all out
 
                     '-----------------------------------
                     'tbPartLocation
@@ -2832,7 +2829,7 @@ Public Class ClsSQLServer
                                " AND LocationId = @LocationId " &
                                " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dAfter - CDbl(txtQtyBeingMoved)).ToString()))
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dIssueQtyBefore - CDbl(txtQtyBeingMoved)).ToString()))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddIssue))
@@ -2856,7 +2853,7 @@ Public Class ClsSQLServer
                 '-----------------------------------
                 'tbPartLocation
                 '-----------------------------------
-                If ds1.Tables(0).Rows.Count = 0 Then
+                If dsReceiptLocation.Tables(0).Rows.Count = 0 Then
                     sql = " INSERT INTO " &
                           " tbPartLocation " &
                           " ( " &
@@ -2868,7 +2865,7 @@ Public Class ClsSQLServer
                     parameters.Add(New KeyValuePair(Of String, Object)("LocationId", HiddenLocationIdAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
                     parameters.Add(New KeyValuePair(Of String, Object)("PartNo", sPartNo.ToString()))
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     da = New SqlDataAdapter(command)
@@ -2893,7 +2890,7 @@ Public Class ClsSQLServer
                               " AND LocationId = @LocationId " &
                               " AND PartNo = @PartNo"
                     parameters = New List(Of KeyValuePair(Of String, Object))()
-                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
+                    parameters.Add(New KeyValuePair(Of String, Object)("Qty", (dReceiptQtyBefore + CDbl(txtQtyBeingMoved)).ToString())) 'Positive number
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
                     parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                     parameters.Add(New KeyValuePair(Of String, Object)("WarehouseName", HiddenWarehouseNameAddReceipt))
@@ -2958,7 +2955,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromWarehouseName", HiddenWarehouseNameAddIssue))
                 parameters.Add(New KeyValuePair(Of String, Object)("FromLocationId", HiddenLocationIdAddIssue))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dAfter.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dIssueQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
@@ -3017,7 +3014,7 @@ Public Class ClsSQLServer
                 parameters.Add(New KeyValuePair(Of String, Object)("Note", txtNoteAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToWarehouseName", HiddenWarehouseNameAddReceipt))
                 parameters.Add(New KeyValuePair(Of String, Object)("ToLocationId", HiddenLocationIdAddReceipt))
-                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dBefore.ToString()))
+                parameters.Add(New KeyValuePair(Of String, Object)("BeforeQty", dReceiptQtyBefore.ToString()))
                 parameters.Add(New KeyValuePair(Of String, Object)("Qty", txtQtyBeingMoved.ToString())) 'Positive number
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdtUser", sUserId))
                 parameters.Add(New KeyValuePair(Of String, Object)("UpdateDt", sUpdateDt))
