@@ -1,5 +1,4 @@
 Partial Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents radUseThisName As System.Windows.Forms.RadioButton
     Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox

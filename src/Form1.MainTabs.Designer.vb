@@ -1,5 +1,4 @@
 Partial Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents radUseInitialFileLocationConvertion As System.Windows.Forms.RadioButton
     Friend WithEvents radUseFolderConvertion As System.Windows.Forms.RadioButton

@@ -1,5 +1,4 @@
 Partial Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents radReplace_Text__Multiple_Pairs As RadioButton
     Friend WithEvents radReplace_Text__1Pair As RadioButton

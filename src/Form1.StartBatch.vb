@@ -4,7 +4,6 @@ Imports Growl_Notification
 
 
 Partial Public Class Form1
-    Inherits Form
 
 #Region " Private Event Handlers. Processed at Form Initialization, to Startup the App "
 

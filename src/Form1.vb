@@ -6,8 +6,6 @@ Imports BatchPrintSW.clsMainFormSettings
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Form1
 
-    Inherits System.Windows.Forms.Form
-
     ''' <summary>
     ''' As a Friend Const, this value is fixed at compile time and visible only within this
     ''' assembly. Every use in the assembly compiles in the literal 2022.
